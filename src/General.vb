@@ -771,7 +771,7 @@ System.Runtime.InteropServices.GuidAttribute)).Value
     ''' </summary>
     ''' <returns>Int32の範囲の乱数</returns>
     Public Function GetRandomValue() As Integer
-        Dim RNG As New Security.Cryptography.RNGCryptoServiceProvider
+        Dim RNG As New System.Security.Cryptography.RNGCryptoServiceProvider
         Dim BytValue(3) As Byte
 
         RNG.GetBytes(BytValue)

@@ -361,7 +361,7 @@ Public Class KouteihyouLayout
             Dim backstyle As New SolidBrush(General_Graphics.GetColor_fromHexColor(fillcolor))
             Dim rect As New RectangleF(X, Y, W, H)
             gr.FillRectangle(backstyle, rect)
-            gr.DrawRectangle(Pn, rect)
+            gr.DrawRectangle(Pn, rect.X, rect.Y, rect.Width, rect.Height)
             If IsDisplayCaption = True AndAlso Not strName = "" Then gr.DrawString(strName, fnt, foreColor, rect.X + rect.Width / 2, rect.Y + rect.Height / 2, sf)
 
             sf.Dispose()
@@ -446,7 +446,7 @@ Public Class KouteihyouLayout
                         gr.DrawEllipse(Pn, rect)
                     Case "四角形"
                         gr.FillRectangle(backcolorBrush, rect)
-                        gr.DrawRectangle(Pn, rect)
+                        gr.DrawRectangle(Pn, rect.X, rect.Y, rect.Width, rect.Height)
                 End Select
                 ' Each space starts a new line, so a label shows one word per line.
                 If Not strName = "" Then gr.DrawString(strName.Replace(" ", vbCrLf), fnt, foreColorBrush, rect, sf)

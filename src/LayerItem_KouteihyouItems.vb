@@ -96,7 +96,7 @@ Public Class LayerItem_KouteihyouItems
             B.Color = SC2
             gr.DrawString(LabelMoji, LabelFont, B, LabelRect, SF)
             ' The frame is drawn last so it stays on top of the fill and the caption.
-            gr.DrawRectangle(P, PR)
+            gr.DrawRectangle(P, PR.X, PR.Y, PR.Width, PR.Height)
 
             LabelFont.Dispose()
             LabelFont = Nothing
@@ -110,7 +110,7 @@ Public Class LayerItem_KouteihyouItems
         Dim TR As RectangleF = New Rectangle(TX, TY, TW, TH)
         P.Color = Color.Black
         P.Width = 2
-        gr.DrawRectangle(P, TR)
+        gr.DrawRectangle(P, TR.X, TR.Y, TR.Width, TR.Height)
 
 
         P.Dispose()

@@ -74,25 +74,25 @@ Public Class LayerItem_Shape
             ' any row with a text ID.
             If Shape_Width > 0 AndAlso Shape_Height > 0 Then
                 Select Case myShapeType
-                    Case LAYER_SHAPE_TYPE.SHAPE_TYPE_RECTANGLE
+                    Case MSP_Shape.ShapeType.Rectangle
                         '矩形
                         gr.FillRectangle(myBrush, Shape_X, Shape_Y, Shape_Width, Shape_Height)
                         ' Fill comes before the outline so the border stays on top of the fill.
                         gr.DrawRectangle(myPen, Shape_X, Shape_Y, Shape_Width, Shape_Height)
 
-                    Case LAYER_SHAPE_TYPE.SHAPE_TYPE_ELLIPSE
+                    Case MSP_Shape.ShapeType.Ellipse
                         '楕円
                         gr.FillEllipse(myBrush, Shape_X, Shape_Y, Shape_Width, Shape_Height)
                         gr.DrawEllipse(myPen, Shape_X, Shape_Y, Shape_Width, Shape_Height)
 
-                    Case LAYER_SHAPE_TYPE.SHAPE_TYPE_CIRCLE
+                    Case MSP_Shape.ShapeType.HalfEllipseRectangle
                         '円
                         gr.FillEllipse(myBrush, Shape_X, Shape_Y, Shape_Width, Shape_Height)
                         ' Circle is drawn as an ellipse, so it is round only when the stored width
                         ' equals the height.
                         gr.DrawEllipse(myPen, Shape_X, Shape_Y, Shape_Width, Shape_Height)
 
-                    Case LAYER_SHAPE_TYPE.SHAPE_TYPE_ROUNDEDRECTANGLE
+                    Case MSP_Shape.ShapeType.RoundedRectangle
                         ' 角丸長方形
                         Dim rect As New Rectangle(CInt(Shape_X), CInt(Shape_Y), CInt(Shape_Width), CInt(Shape_Height))
                         'かどまるの大きさ

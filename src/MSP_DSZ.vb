@@ -243,7 +243,7 @@ Public Class LayerItem_DousenzuLegend
                 New PointF(LegendLine_X + LegendLine_W - 16 - 8, LegendLine_Y + LegendLine_H / 2)
             }
             gr.FillRectangle(Brushes.White, rectSample)
-            gr.DrawRectangle(Pens.Black, rectSample)
+            gr.DrawRectangle(Pens.Black, rectSample.X, rectSample.Y, rectSample.Width, rectSample.Height)
             gr.DrawLines(penKondate, pts)
             General_DrawShape.DrawArrowHead(gr, penKondate, pts(0), pts(1), 16, 30)
 
@@ -284,7 +284,7 @@ Public Class LayerItem_DousenzuLegend
                     New PointF(LegendLine_X + LegendLine_W - 16 - 8, LegendLine_Y + LegendLine_H / 2)
                 }
                 gr.FillRectangle(Brushes.White, rectSample)
-                gr.DrawRectangle(Pens.Black, rectSample)
+                gr.DrawRectangle(Pens.Black, rectSample.X, rectSample.Y, rectSample.Width, rectSample.Height)
                 gr.DrawLines(penKondate, pts)
                 General_DrawShape.DrawArrowHead(gr, penKondate, pts(0), pts(1), 16, 30)
 
@@ -293,7 +293,7 @@ Public Class LayerItem_DousenzuLegend
             ' One row height is added per ingredient matched by the filter, visible or not. For
             ' example, 3 matches at height 20 add 60.
             Full_rect.Height += DR.Length * ItemH
-            gr.DrawRectangle(penRect, Full_rect)
+            gr.DrawRectangle(penRect, Full_rect.X, Full_rect.Y, Full_rect.Width, Full_rect.Height)
         Next
 
         font.Dispose()

@@ -567,6 +567,9 @@ Public Class MSP_KouteihyouArea
         PointBox
         KouteiItem
         LabelItem
+        CapacityDefine
+        StaffDefine
+        StaffRow
     End Enum
 
 

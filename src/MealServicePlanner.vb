@@ -149,7 +149,7 @@ Public Class MealServicePlanner
         For Each pathSource In System.IO.Directory.GetDirectories(sourceFolder)
             'pathSourceのディレクトリ名(フルパスではない)を取得し、destFolderへ追加する
             Dim pathTarget = System.IO.Path.Combine(destFolder, System.IO.Path.GetFileName(pathSource))
-            If Not System.IO.Path.Exists(pathTarget) Then
+            If Not System.IO.Directory.Exists(pathTarget) Then
                 System.IO.Directory.CreateDirectory(pathTarget)
             End If
             'フォルダをコピーする
@@ -161,7 +161,7 @@ Public Class MealServicePlanner
             'filePathのファイル名(フルパスではない)を取得し、destFolderへ追加する
             Dim filePathTarget = System.IO.Path.Combine(destFolder, System.IO.Path.GetFileName(filePath))
             ' Existing files are kept, so user changes survive a restart.
-            If Not System.IO.Path.Exists(filePathTarget) Then
+            If Not System.IO.File.Exists(filePathTarget) Then
                 System.IO.File.Copy(filePath, filePathTarget, False)
             End If
         Next
@@ -515,7 +515,7 @@ Public Class MealServicePlanner
 
                 ApplyBackupDataRow(DT_DsnKondateBackup, DSN_KT.DT_DsnKondate, KondateID)
 
-                Dim ShokuzaiAry() As String = DR("Shokuzai").ToString.Split("/", StringSplitOptions.None)
+                Dim ShokuzaiAry() As String = DR("Shokuzai").ToString.Split({"/"}, StringSplitOptions.None)
                 For Each Shokuzai As String In ShokuzaiAry
                     ' Empty pieces are skipped, so "人参//玉葱" or a trailing "/" adds no blank
                     ' ingredient.
