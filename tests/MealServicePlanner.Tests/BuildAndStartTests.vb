@@ -1,0 +1,50 @@
+Imports System.IO
+
+Public Class BuildAndStartTests
+
+    <Fact>
+    Public Sub LicenceCheckRefusesWithoutLicence()
+        TestHost.Start()
+        Dim sec As New Security(StartUp.MSP.IniDirectory)
+        sec.CheckSecurityDate()
+        Assert.Equal("NG", sec.CheckStatus)
+        Assert.Equal("L01", sec.MSGID)
+
+        Using frm As New frmSecurityCheckPassword(StartUp.MSP.IniDirectory)
+            frm.txtPassword.Text = "password"
+            TestHost.Click(frm.btnOK)
+            Assert.NotEqual(DialogResult.OK, frm.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IniFileWritesAndReadsBack()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N"), "T.ini")
+        Dim ini As New IniFile8.IniFile(path)
+        Assert.Equal("def", ini.ReadString("LIF", "SID", "def"))
+        ini.WriteString("LIF", "SID", "a=b")
+        ini.WriteString("ENV", "COM", "c")
+        ini.WriteString("LIF", "SID", "x=y")
+        Assert.Equal("x=y", ini.ReadString("LIF", "SID", "def"))
+        Assert.Equal("c", ini.ReadString("ENV", "COM", "def"))
+        Assert.Equal("def", ini.ReadString("LIF", "PWD", "def"))
+    End Sub
+
+    <Fact>
+    Public Sub DocumentWithMenusIsSavedAndOpened()
+        TestHost.NewDocumentWithMenus("カレー|人参/玉葱|田中,鈴木", "サラダ|胡瓜|佐藤")
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
+        Assert.Equal(2, StartUp.MSP.KTH.HinagataInfo.DT_KondateStaffs.Rows.Count)
+        TestHost.CloseDialogsDuring(Sub() Assert.Equal(DialogResult.OK, StartUp.MSP.SaveFile(path, False)))
+        Assert.True(File.Exists(path))
+
+        StartUp.MSP.Initialize()
+        Assert.Equal(0, StartUp.MSP.KTH.HinagataInfo.DT_KondateStaffs.Rows.Count)
+
+        TestHost.CloseDialogsDuring(Sub() StartUp.MSP.OpenFile(path))
+        Dim rows = StartUp.MSP.KTH.HinagataInfo.DT_KondateStaffs.Rows.Cast(Of DataRow).ToList
+        Assert.Equal({"カレー", "サラダ"}, rows.Select(Function(r) r("Kondate").ToString))
+        Assert.Equal("人参/玉葱", rows(0)("Shokuzai").ToString)
+        Assert.Equal(3, StartUp.MSP.DSZ.DousenDefine_Shokuzai.DT_DsnShokuzai.Rows.Count)
+    End Sub
+End Class
