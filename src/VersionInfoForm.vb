@@ -16,7 +16,7 @@ Public Class VersionInfoForm
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.CenterScreen
         Text = "バージョン情報"
     End Sub
 End Class
