@@ -343,6 +343,9 @@ Partial Public Class FrmMain
                 If Not IsNothing(StartUp.MSP) Then
                     StartUp.MSP.SetUcBasicInfomation()
                 End If
+            ElseIf Not IsNothing(StartUp.MSP) Then
+                ' 工程表・動線図のタブで現在のモードを切り替える（基本情報ではそのモードを残す）
+                StartUp.MSP.CurrentSystemMode = If(tbcMain.SelectedTab Is tbpDousenzu, SystemMode.DSZ, SystemMode.KTH)
             End If
         End If
     End Sub

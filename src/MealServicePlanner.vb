@@ -322,6 +322,9 @@ Public Class MealServicePlanner
 
         If IsCancel = False Then
             Initialize()
+            StartUp.FrmMain.SetUcTool_LabelItems()
+            StartUp.FrmMain.SetUcTool_KuikiItems()
+            StartUp.FrmMain.SetUcTool_DosenItems()
             StartUp.MSP.KTH.Layout.RefreshKouteihyou()
             StartUp.MSP.DSZ.Layout.RefreshDousenzu()
             StartUp.FrmMain.tbcMain.Visible = True
@@ -637,9 +640,9 @@ Public Class MealServicePlanner
         Select Case StartUp.MSP.CurrentSystemMode
             Case SystemMode.ZMN
             Case SystemMode.DSZ
-                StartUp.FrmMain.tbcMain.SelectedTab = StartUp.FrmMain.tbcMain.TabPages("Dousenze")
+                StartUp.FrmMain.tbcMain.SelectedTab = StartUp.FrmMain.tbcMain.TabPages("tbpDousenzu")
             Case SystemMode.KTH
-                StartUp.FrmMain.tbcMain.SelectedTab = StartUp.FrmMain.tbcMain.TabPages("Kouteihyou")
+                StartUp.FrmMain.tbcMain.SelectedTab = StartUp.FrmMain.tbcMain.TabPages("tbpKouteihytou")
         End Select
     End Sub
 
