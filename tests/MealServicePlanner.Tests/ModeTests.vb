@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' 現在のモード、タブの切り替え、新規作成時のツールボード
 ''' </summary>
