@@ -97,6 +97,13 @@ Public Class frmPrintPreview
                 pDocument.DefaultPageSettings.Landscape = Not pDocument.DefaultPageSettings.Landscape
             End If
         End If
+        'Mono はプレビューと印刷で Landscape を見ずに用紙の幅・高さのまま描くため、横向きは幅と高さを入れ替えた用紙で表す
+        With pDocument.DefaultPageSettings
+            If .Landscape Then
+                .PaperSize = New Printing.PaperSize(.PaperSize.PaperName, .PaperSize.Height, .PaperSize.Width)
+                .Landscape = False
+            End If
+        End With
 
         'プレビュー更新
         pPreviewCtrl.InvalidatePreview()
@@ -149,6 +156,8 @@ Public Class frmPrintPreview
                 End Select
 
                 ' Printing runs the same PrintPage handler as the preview, with IsPreview false.
+                ' プレビューが差し替えたままの PrintController（Mono）をプリンタ用に戻す
+                dlg.Document.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController)
                 dlg.Document.Print()
 
             End If
