@@ -589,7 +589,7 @@ Public Class DousenzuLayout
                 ' The Modifiers test is exact, so Ctrl+Shift+Z never reaches the Ctrl-only branch
                 ' below.
                 If e.KeyCode = Keys.Z Then
-                    If FrmMain.mnuRedo.Enabled = False Then
+                    If MSP.HST.IsEnableRedo Then
                         Call MSP.HST.ReDo()
                     End If
                 End If
@@ -597,7 +597,7 @@ Public Class DousenzuLayout
             ElseIf e.Modifiers = Keys.Control Then
 
                 If e.KeyCode = Keys.Z Then
-                    If FrmMain.mnuUndo.Enabled = False Then
+                    If MSP.HST.IsEnableUndo Then
                         Call MSP.HST.UnDo()
                     End If
                 End If
@@ -1124,6 +1124,7 @@ Public Class DousenzuLayout
 
                         '選択ハンドルを移動
                         Call SetSelectionGripPoints(.ArySelectionSet, .DisplaySet)
+                        .IsAddHistory = IsShape OrElse IsDousen OrElse IsDousenPoint
 
                         If IsShape = True Then
                             PaintContent(Nothing, .LayerSet.Shape, .DisplaySet)
@@ -1298,6 +1299,9 @@ Public Class DousenzuLayout
                     Case ControlMode.Pointer
                         Call RefreshDousenzu()
 
+                    Case ControlMode.ShapeRectangle, ControlMode.ShapeEllipse, ControlMode.ShapeHalfEllipseRectangle, ControlMode.ShapeRoundedRectangle
+                        .IsAddHistory = True
+
                     Case ControlMode.SetScaleX
 
                         ' IsMouseDown is False here, so the end point follows the pointer without
@@ -1347,7 +1351,8 @@ Public Class DousenzuLayout
             End If
 
             ' History is written once per gesture, on release. The flag is raised by the modes
-            ' that change data: adding or deleting lines and setting base lines.
+            ' that change data: adding or deleting lines, adding or moving shapes and lines, and
+            ' setting base lines.
             If .IsAddHistory = True Then
                 MSP.HST.AddHistory(SystemMode.DSZ)
                 .IsAddHistory = False

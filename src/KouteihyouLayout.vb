@@ -317,6 +317,11 @@ Public Class KouteihyouLayout
         Else
             Select Case e.KeyCode
                 Case Keys.Z
+                    If e.Modifiers = (Keys.Control Or Keys.Shift) AndAlso MSP.HST.IsEnableRedo Then
+                        MSP.HST.ReDo()
+                    ElseIf e.Modifiers = Keys.Control AndAlso MSP.HST.IsEnableUndo Then
+                        MSP.HST.UnDo()
+                    End If
             End Select
         End If
     End Sub
@@ -626,6 +631,7 @@ Public Class KouteihyouLayout
                         End If
                         ActSelectionSet.Type = SelectionType.KouteiItem
                         ActSelectionSet.DR = MSP.KTH.KouteihyouItems.AddDataRow(ActSelectionSet.KondateID, ActSelectionSet.StaffSubIndex, ActSelectionSet.StaffRowIndex, 1, "工程", startTime, endTime)
+                        IsAddHistory = True
                         ReDim ArySelectionSet(0)
                         ArySelectionSet(0) = ActSelectionSet
                         SetSelectionGripPoints_KouteiItem(ActSelectionSet, Me.DisplaySet)
@@ -751,6 +757,7 @@ Public Class KouteihyouLayout
                     Next
                     If IsKouteiItemSelect Then PaintContent(Nothing, LayerSet.KouteihyouItems, Me.DisplaySet)
                     If IsLabelItemSelect Then PaintContent(Nothing, LayerSet.KouteihyouLabels, Me.DisplaySet)
+                    If IsLabelItemSelect Then IsAddHistory = True
                     If IsKouteiItemSelect OrElse IsLabelItemSelect Then PaintContent(Nothing, LayerSet.SelectionSet_KTH, Me.DisplaySet)
 
                     MargeLayers()
@@ -985,7 +992,7 @@ Public Class KouteihyouLayout
         ' One history entry is added per mouse release when a change flagged it, and the flag is
         ' cleared so it is not added twice.
         If IsAddHistory Then
-            MSP.HST.AddHistory(SystemMode.DSZ)
+            MSP.HST.AddHistory(SystemMode.KTH)
             IsAddHistory = False
         End If
     End Sub

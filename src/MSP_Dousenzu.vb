@@ -69,7 +69,7 @@ Public Class MSP_Dousenzu
     End Sub
     ''' <summary>
     ''' Layout, Controls and the context menu are kept as they are. HT is emptied without disposing
-    ''' its tables.
+    ''' its tables, then holds the new tables that undo restores.
     ''' </summary>
     Public Sub Initialize()
         Me.HT.Clear()
@@ -81,6 +81,9 @@ Public Class MSP_Dousenzu
         Me.Legend.Initialize()
         Me.BaseScale.Initialize()
         Me.FloorImgSet.Initialize()
+        For Each DT As DataTable In {Me.Dousen.DT_Dousen, Me.Dousen.DT_Point, Me.Shape.DT_Shape, Me.Text.DT_Text}
+            Me.HT.Add(DT.TableName, DT)
+        Next
     End Sub
 
     ''' <summary>

@@ -120,12 +120,16 @@ Public Class MSP_History
 
         ' Row 0 is the oldest snapshot kept, so there is nothing to undo from it.
         If currentIndex > 0 Then
-            dr = DT_Histroy.Rows(currentIndex - 1)
-            Dim tgtHistoryID As String = dr(clmID).ToString
-            Dim tgtSystemMode As String = dr(clmSystemMode).ToString
-
-            Me.CurrentID = tgtHistoryID
-            LoadData(tgtHistoryID, tgtSystemMode)
+            Dim tgtSystemMode As String = DT_Histroy.Rows(currentIndex)(clmSystemMode).ToString
+            Me.CurrentID = DT_Histroy.Rows(currentIndex - 1)(clmID).ToString
+            '戻す操作と同じモードの直前の履歴を復旧（履歴は両画面で共通のため）
+            For i As Integer = currentIndex - 1 To 0 Step -1
+                dr = DT_Histroy.Rows(i)
+                If dr(clmSystemMode).ToString = tgtSystemMode Then
+                    LoadData(dr(clmID).ToString, tgtSystemMode)
+                    Exit For
+                End If
+            Next
         Else
             '起動時画面
 
@@ -164,15 +168,21 @@ Public Class MSP_History
                     StartUp.MSP.DSZ.Layout.bgwPaint.CancelAsync()
                     ' An empty or evicted snapshot leaves the current tables in place, though the
                     ' diagram is still refreshed.
-                    If Me.GetMemoryHistory(ID).Count > 0 Then
-                        Me.DisposeHashtables(StartUp.MSP.DSZ.HT)
-                        ' HT then holds the stored snapshot tables themselves, not copies.
-                        StartUp.MSP.DSZ.HT = Me.GetMemoryHistory(ID)
-                    End If
+                    RestoreTables(StartUp.MSP.DSZ.HT, ID)
                     StartUp.MSP.DSZ.Layout.RefreshDousenzu()
                 Case MealServicePlanner.SystemMode.KTH
+                    RestoreTables(StartUp.MSP.KTH.HT, ID)
+                    StartUp.MSP.KTH.Layout.RefreshKouteihyou()
             End Select
         End If
+    End Sub
+
+    Public Sub RestoreTables(HT As Hashtable, ID As String)
+        '作業用テーブルのDataRowを一旦全削除し、復元データをコピーして注入
+        For Each DT As DataTable In Me.GetMemoryHistory(ID).Values
+            CType(HT(DT.TableName), DataTable).Clear()
+            CType(HT(DT.TableName), DataTable).Merge(DT)
+        Next
     End Sub
 
     Public Sub DisposeHashtables(ByRef HT As Hashtable)

@@ -39,6 +39,9 @@ Public Class MSP_Kouteihyou
         KouteihyouLabels.Initialize()
         LabelDefine.Initialize()
         KuikiDefine.Initialize()
+        For Each DT As DataTable In {KouteihyouItems.DT_KouteiItems, KouteihyouLabels.DT_KouteiLabels}
+            HT.Add(DT.TableName, DT)
+        Next
     End Sub
     Public Sub SaveFiles(ByVal DirectoryPath As String)
         If Not Directory.Exists(DirectoryPath) Then Directory.CreateDirectory(DirectoryPath)

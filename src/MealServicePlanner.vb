@@ -552,6 +552,10 @@ Public Class MealServicePlanner
         ' From now on SetUcBasicInfomation loads from HinagataInfo instead of the CNF defaults.
         HI.IsNew = False
 
+        '適用後の状態を両画面の履歴に登録（最初の編集を元に戻せるように）
+        HST.AddHistory(SystemMode.DSZ)
+        HST.AddHistory(SystemMode.KTH)
+
         RefreshCurrentMode(True)
     End Sub
 
@@ -901,6 +905,8 @@ Public Class MealServicePlanner
             '動線図情報の読み込み
             DirPath = Path.Combine(WorkDirPath, SubDir_DSZ)
             StartUp.MSP.DSZ.LoadFiles(DirPath)
+            HST.AddHistory(SystemMode.DSZ)
+            HST.AddHistory(SystemMode.KTH)
 
 
             FilePath_MSPF = FilePath
