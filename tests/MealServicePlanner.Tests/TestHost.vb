@@ -23,6 +23,7 @@ Public Module TestHost
     ''' </summary>
     Public Sub NewDocumentWithMenus(ParamArray menus As String())
         Start()
+        StartUp.MSP.IsCheckFile = False '前のテストの文書について保存を問わずに新規作成する
         CloseDialogsDuring(Sub() StartUp.MSP.NewFile())
         StartUp.MSP.SetUcBasicInfomation()
         Dim grid As DataGridView = StartUp.FrmMain.UcBasicInformation.dgvKondateInfo
