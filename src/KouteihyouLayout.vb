@@ -647,6 +647,7 @@ Public Class KouteihyouLayout
                         ' A new label starts at the clicked time and row fraction, at the minimum
                         ' label size.
                         ActSelectionSet.DR = MSP.KTH.KouteihyouLabels.AddDataRow(ActLabelDefineID, ActSelectionSet.KondateID, ActSelectionSet.StaffSubIndex, ActSelectionSet.StaffRowIndex, ActSelectionSet.mdCoordinatesTime, ActSelectionSet.mdCoordinatesRateY, LabelMinSize.Width, LabelMinSize.Width)
+                        IsAddHistory = True
                         ActSelectionSet.Rect = MSP.KTH.KouteihyouArea.GetKouteiLabelRect(ActSelectionSet.DR, MSP.KTH.HinagataInfo)
                         ReDim ArySelectionSet(0)
                         ArySelectionSet(0) = ActSelectionSet

@@ -169,9 +169,11 @@ Public Class MSP_History
                     ' An empty or evicted snapshot leaves the current tables in place, though the
                     ' diagram is still refreshed.
                     RestoreTables(StartUp.MSP.DSZ.HT, ID)
+                    StartUp.MSP.DSZ.Layout.ArySelectionSet = {} '選択中の行は復元で差し替わる
                     StartUp.MSP.DSZ.Layout.RefreshDousenzu()
                 Case MealServicePlanner.SystemMode.KTH
                     RestoreTables(StartUp.MSP.KTH.HT, ID)
+                    StartUp.MSP.KTH.Layout.ArySelectionSet = {}
                     StartUp.MSP.KTH.Layout.RefreshKouteihyou()
             End Select
         End If
