@@ -1,4 +1,4 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+﻿<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' テストの開始：ライセンス確認の後ろで、プログラムの Load と同じようにモデルと画面をつなぐ
@@ -23,7 +23,7 @@ Public Module TestHost
     ''' </summary>
     Public Sub NewDocumentWithMenus(ParamArray menus As String())
         Start()
-        StartUp.MSP.IsCheckFile = False '前のテストの文書について保存を問わずに新規作成する
+        StartUp.MSP.IsCheckFile = False ' 前のテストの文書について保存を尋ねない
         CloseDialogsDuring(Sub() StartUp.MSP.NewFile())
         StartUp.MSP.SetUcBasicInfomation()
         Dim grid As DataGridView = StartUp.FrmMain.UcBasicInformation.dgvKondateInfo
