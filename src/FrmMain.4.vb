@@ -73,7 +73,7 @@ Partial Public Class FrmMain
                     Next
 
                     '新たなIDを振る
-                    If IsDBNull(NewDR("ID")) Then
+                    If IsDBNull(NewDR("ID")) OrElse NewDR("ID").ToString = "" Then
                         ' Rows that already had an ID keep it, and only rows entered without one
                         ' get a new ID.
                         NewDR("ID") = LblDefine.GetNewID
@@ -334,6 +334,10 @@ Partial Public Class FrmMain
 
             frmPRV.ShowDialog(Me)
         End Using
+    End Sub
+
+    Private Sub UcToolPrintKouteihyou_ItemClick(sender As Object, e As EventArgs) Handles UcToolPrintKouteihyou.ItemClick
+        tsmFile_Print_Click(sender, e)
     End Sub
 
     Private Sub tbcMain_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbcMain.SelectedIndexChanged

@@ -241,7 +241,7 @@ Public Class KouteihyouLayout
     Public Function GetGripPoints_KouteiItem(ByVal X As Single, ByVal Y As Single, ByVal W As Single, ByVal H As Single,
                      ByVal Deg As Single, ByVal DisplaySet As DisplaySet) As PointF()
         Dim j As Integer
-        Dim rtn(8) As PointF
+        Dim rtn(7) As PointF
         '左上～左下まで順番に8点をとってくるルーチン
         j = 0
         rtn(0).X = X : rtn(0).Y = Y
@@ -652,7 +652,7 @@ Public Class KouteihyouLayout
                     End If
 
                 Case ControlMode.AddKouteiKuiki
-                    ActSelectionSet = MSP.KTH.KouteihyouArea.GetSelectionSet_fromLocation(e.Location, DisplaySet, MSP.KTH.HinagataInfo)
+                    ActSelectionSet = MSP.KTH.KouteihyouArea.GetSelectionSet_KouteiItemFromLocation(e.Location, DisplaySet, MSP.KTH.HinagataInfo)
                     Select Case ActSelectionSet.Type
                         ' Empty cells and header areas take no area colour. Only a task block
                         ' under the cursor does.

@@ -225,7 +225,8 @@ Public Class UcBasicInformation
         Dim ReferenceFilePath As String = ""
         ' The values must follow the column order. The button cell takes Nothing. An empty ID
         ' marks the row as unlinked, so deleting it needs no confirmation.
-        dgvKondateInfo.Rows.Insert(insertRowIndex, KondateID, Kondate, Shokuzai, Staffs, IsAllergyFriendly, Nothing, ReferenceFilePath)
+        dgvKondateInfo.Rows.Insert(insertRowIndex, 1)
+        dgvKondateInfo.Rows(insertRowIndex).SetValues(KondateID, Kondate, Shokuzai, Staffs, IsAllergyFriendly, Nothing, ReferenceFilePath)
 
     End Sub
 End Class
