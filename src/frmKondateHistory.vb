@@ -12,7 +12,7 @@ Public Class frmKondateHistory
         End If
     End Sub
 
-    Private Sub DGV_DataSourceChanged(sender As Object, e As EventArgs) Handles DGV.DataSourceChanged
+    Private Sub DGV_DataSourceChanged(sender As Object, e As EventArgs) Handles DGV.DataSourceChanged, DGV.DataBindingComplete
 
         For Each col As DataGridViewColumn In DGV.Columns
             col.ReadOnly = True
