@@ -63,7 +63,7 @@ Partial Public Class FrmMain
                         Try
                             ' An empty cell is stored as DBNull, the value a DataRow uses for a
                             ' missing field.
-                            If IsNothing(frmDGVRow.Cells(col.Name).Value) Then
+                            If IsNothing(frmDGVRow.Cells(col.Name).Value) OrElse frmDGVRow.Cells(col.Name).Value.ToString = "" Then
                                 NewDR(col.Name) = DBNull.Value
                             Else
                                 NewDR(col.Name) = frmDGVRow.Cells(col.Name).Value
@@ -73,7 +73,7 @@ Partial Public Class FrmMain
                     Next
 
                     '新たなIDを振る
-                    If IsDBNull(NewDR("ID")) OrElse NewDR("ID").ToString = "" Then
+                    If IsDBNull(NewDR("ID")) Then
                         ' Rows that already had an ID keep it, and only rows entered without one
                         ' get a new ID.
                         NewDR("ID") = LblDefine.GetNewID
