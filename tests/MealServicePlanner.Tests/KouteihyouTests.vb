@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
@@ -47,7 +46,7 @@ Public Class KouteihyouTests
 
     ''' <summary>工程表の画面にマウス操作（"MouseDown" など）を送る</summary>
     Private Shared Sub Mouse(name As String, p As Point, Optional button As MouseButtons = MouseButtons.Left, Optional delta As Integer = 0)
-        Dim args As New MouseEventArgs(If(name = "MouseMove" AndAlso button = MouseButtons.None, MouseButtons.None, button), 1, p.X, p.Y, delta)
+        Dim args As New MouseEventArgs(button, 1, p.X, p.Y, delta)
         GetType(Control).GetMethod("On" & name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(StartUp.ucKTH_DOC, {args})
         WaitPaint()
     End Sub
@@ -188,8 +187,10 @@ Public Class KouteihyouTests
         Dim y As Integer = DS.Offset.Y
         Mouse("MouseWheel", New Point(100, 100), MouseButtons.None, -120)
         Assert.True(DS.Offset.Y < y)
-        StartUp.MSP.KTH.Layout.PreviewKeyDown(StartUp.ucKTH_DOC, New PreviewKeyDownEventArgs(Keys.Right))
         Dim x As Integer = DS.Offset.X
+        StartUp.MSP.KTH.Layout.PreviewKeyDown(StartUp.ucKTH_DOC, New PreviewKeyDownEventArgs(Keys.Right))
+        Assert.True(DS.Offset.X < x)
+        x = DS.Offset.X
         StartUp.FrmMain.tsbKTH_Move.PerformClick()
         Drag(New Point(300, 300), New Point(340, 300))
         Assert.Equal(x + 40, DS.Offset.X)
