@@ -63,7 +63,7 @@ Partial Public Class FrmMain
                         Try
                             ' An empty cell is stored as DBNull, the value a DataRow uses for a
                             ' missing field.
-                            If IsNothing(frmDGVRow.Cells(col.Name).Value) Then
+                            If IsNothing(frmDGVRow.Cells(col.Name).Value) OrElse frmDGVRow.Cells(col.Name).Value.ToString = "" Then
                                 NewDR(col.Name) = DBNull.Value
                             Else
                                 NewDR(col.Name) = frmDGVRow.Cells(col.Name).Value
@@ -334,6 +334,10 @@ Partial Public Class FrmMain
 
             frmPRV.ShowDialog(Me)
         End Using
+    End Sub
+
+    Private Sub UcToolPrintKouteihyou_ItemClick(sender As Object, e As EventArgs) Handles UcToolPrintKouteihyou.ItemClick
+        tsmFile_Print_Click(sender, e)
     End Sub
 
     Private Sub tbcMain_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbcMain.SelectedIndexChanged
