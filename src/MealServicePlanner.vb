@@ -401,7 +401,7 @@ Public Class MealServicePlanner
                 ColIndex = UC.dgvKondateInfo.Columns("Staffs").Index
                 Row.Cells(ColIndex).Value = DR("Staffs").ToString
                 ColIndex = UC.dgvKondateInfo.Columns("IsAllergyFriendly").Index
-                Row.Cells(ColIndex).Value = DR("IsAllergyFriendly").ToString
+                Row.Cells(ColIndex).Value = DR("IsAllergyFriendly")
 
                 UC.dgvKondateInfo.Rows.Add(Row)
             Next

@@ -129,9 +129,10 @@ Public Class frmKondateHistory
                     End If
                 Next
             Else
-                ' The info-only mode copies no ID, so the plan row is not linked to the history
-                ' entry.
+                ' The info-only mode copies no ID and no reference file, so the plan row is not
+                ' linked to the history entry.
                 ID = ""
+                FilePath = ""
             End If
 
             If TargetIndex > -1 Then

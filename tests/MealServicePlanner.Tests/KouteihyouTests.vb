@@ -339,4 +339,30 @@ Public Class KouteihyouTests
         Dim shown As List(Of String) = TestHost.CloseDialogsDuring(Sub() TestHost.Click(StartUp.FrmMain.UcToolPrintKouteihyou))
         Assert.NotEmpty(shown)
     End Sub
+
+    <Fact>
+    Public Sub PastMenuInfoOnlyGetsItsOwnFlowLineMenu()
+        NewChart()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
+        TestHost.CloseDialogsDuring(Sub() StartUp.MSP.SaveFile(path, False))
+
+        NewFile()
+        StartUp.MSP.SetUcBasicInfomation()
+        Dim UC As UcBasicInformation = StartUp.FrmMain.UcBasicInformation
+        Dim grid As DataGridView = UC.dgvKondateInfo
+        grid.CurrentCell = grid.Rows(0).Cells("Kondate")
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("KondateHistoryButton").Index, 0)})
+        Dim hist As frmKondateHistory = UC.frmKondateHistory
+        hist.cmbReferenceType.SelectedIndex = 1
+        Dim view As DataView = DirectCast(hist.DGV.DataSource, DataView)
+        hist.DGV.CurrentCell = hist.DGV.Rows(Enumerable.Range(0, view.Count).First(Function(i) view(i)("FilePath").ToString = path)).Cells(1)
+        TestHost.Click(hist.btnApplayKondate)
+        hist.Close()
+
+        ' 情報のみの適用は参照ファイルを持たず、献立と食材が動線の定義に入る
+        TestHost.CloseDialogsDuring(Sub() TestHost.Click(UC.btnApply))
+        Dim kondate As String = StartUp.MSP.KTH.HinagataInfo.DT_KondateStaffs.Rows(0)("Kondate").ToString
+        Assert.Contains(kondate, StartUp.MSP.DSZ.DousenDefine_Kondate.DT_DsnKondate.Select().Select(Function(r) r("Kondate").ToString))
+        Assert.NotEmpty(StartUp.MSP.DSZ.DousenDefine_Shokuzai.DT_DsnShokuzai.Select())
+    End Sub
 End Class
