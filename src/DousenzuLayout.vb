@@ -872,6 +872,12 @@ Public Class DousenzuLayout
                             End If
                         End Try
 
+                    Else
+                        ' 図形でなければ、動線の辺に点を追加する
+                        Call .AddDousenPoint(e.Location)
+                        PaintContent(Nothing, .LayerSet.Dousen, .DisplaySet)
+                        Call MargeLayers()
+                        .IsAddHistory = True
                     End If
 
                 Case Else
@@ -1312,7 +1318,7 @@ Public Class DousenzuLayout
                         ' the second point: the distance is asked for and the flag is flipped. A
                         ' click without movement leaves the flag raised and waits for a second
                         ' click.
-                        If .DisplaySet.LastMouseMoveLocation.Equals(e.Location) = False Then
+                        If .DisplaySet.LastMouseMoveLocation <> e.Location Then
                             SetEndPoint(e.Location, .BasePointHor, BaseType.HOR, True)
                             .BasePointHor.IsFirstSetted = Not .BasePointHor.IsFirstSetted
                         End If
@@ -1325,7 +1331,7 @@ Public Class DousenzuLayout
 
                         SetEndPoint(e.Location, .BasePointVer, BaseType.VER, False)
 
-                        If .DisplaySet.LastMouseMoveLocation.Equals(e.Location) = False Then
+                        If .DisplaySet.LastMouseMoveLocation <> e.Location Then
                             SetEndPoint(e.Location, .BasePointVer, BaseType.VER, True)
                             .BasePointVer.IsFirstSetted = Not .BasePointVer.IsFirstSetted
                         End If
@@ -1486,7 +1492,8 @@ Public Class DousenzuLayout
 
         '選択ハンドルの表示座標
 
-        Dim RotationGripOffsetDistance As PointF = DisplaySet.GetAbsoluteCoordinates(New PointF(0, -48), DisplaySet.Offset, DisplaySet.Scale)
+        ' 回転グリップは GetGripPoints と同じく、上辺中央から画面上 48 ピクセル上（倍率のみで換算）
+        Dim RotationGripOffsetDistance As New PointF(0, -48 / DisplaySet.Scale)
 
         SelectGripPoints.Rotation = New PointF(CX, MinY + RotationGripOffsetDistance.Y) '回転グリップ
         SelectGripPoints.TopLeft = New PointF(MinX, MinY) '斜め移動
@@ -2070,7 +2077,7 @@ Public Class DousenzuLayout
 
                 Dim AbsPt As System.Drawing.PointF = .DisplaySet.GetAbsoluteCoordinates(Location, .DisplaySet.Offset, .DisplaySet.Scale)
 
-                Dim ResultDT_Point As DataTable = Nothing
+                Dim ResultDousenID As String = Nothing
                 Dim ResultInsertIndex As Integer = -1
                 Dim MinDistance As Single = Single.MaxValue
 
@@ -2096,16 +2103,17 @@ Public Class DousenzuLayout
                         Distance = CheckLine.CheckOnLine(PtF_1.X, PtF_1.Y, PtF_2.X, PtF_2.Y, AbsPt.X, AbsPt.Y, 8)
                         If Distance >= 0 AndAlso MinDistance > Distance Then
                             MinDistance = Distance
-                            ResultDT_Point = DT_Point
-                            ResultInsertIndex = PTIdx
+                            ResultDousenID = DousenID
+                            ' 辺の後ろ側の点（Index の大きい方）の位置に挿入する
+                            ResultInsertIndex = DR_Point.Item("Index")
                         End If
 
                     Next
 
                 Next
 
-                If IsNothing(ResultDT_Point) = False AndAlso ResultInsertIndex <> -1 Then
-                    AddDousenPoint(Location, ResultDT_Point, ResultInsertIndex)
+                If IsNothing(ResultDousenID) = False AndAlso ResultInsertIndex <> -1 Then
+                    AddDousenPoint(Location, ResultDousenID, ResultInsertIndex)
                 End If
 
             End If
@@ -2113,25 +2121,20 @@ Public Class DousenzuLayout
 
     End Sub
 
-    Public Sub AddDousenPoint(Location As PointF, ByRef DT_Point As DataTable, InsertIndex As Integer)
+    Public Sub AddDousenPoint(Location As PointF, DousenID As String, InsertIndex As Integer)
         With Me
 
-            If IsNothing(DT_Point) = True OrElse IsNothing(.FloorImgSet) = True Then
+            If IsNothing(DousenID) = True OrElse IsNothing(.FloorImgSet) = True Then
                 Exit Sub
             Else
 
                 Dim NewLocation As PointF
-                Dim DousenID As String = Nothing
-                Dim DR_Point As DataRow
+                Dim NearDousenID As String = Nothing
 
                 Dim NearestPtDR As DataRow = Nothing
-                NewLocation = GetNearDousenAbsLocation(Location, DousenID, NearestPtDR, Nothing)
+                NewLocation = GetNearDousenAbsLocation(Location, NearDousenID, NearestPtDR, Nothing)
 
-                DR_Point = DT_Point.NewRow
-                DR_Point.Item("ID") = "RUP_" & General.GetID()
-                DR_Point.Item("X") = NewLocation.X
-                DR_Point.Item("Y") = NewLocation.Y
-                DT_Point.Rows.InsertAt(DR_Point, InsertIndex)
+                MSP.DSZ.Dousen.AddDousenPoint(DousenID, InsertIndex, NewLocation)
 
             End If
         End With
@@ -2707,7 +2710,8 @@ Public Class DousenzuLayout
             ' negatives maps it into 0 to 360; up-left gives -135 + 90 = -45, which is stored as
             ' 315.
             If Rotation < 0 Then Rotation += 360
-            DR_Shape.Item("Shape_Rotation") = Rotation
+            ' Only Shape rows are rotated, as in MoveGrip; other selected rows are passed over.
+            If DR_Shape.Table.TableName = "Shape" Then DR_Shape.Item("Shape_Rotation") = Rotation
         Next
 
         FrmMain.tstb_R.Text = Rotation

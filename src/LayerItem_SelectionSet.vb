@@ -1,7 +1,7 @@
 Imports System.Drawing.Drawing2D
 
 ''' <summary>
-''' Draws a frame and eight grips for each selected Shape, Text, Dousen, DousenPoint or Legend row.
+''' Draws a frame, eight grips and the rotation grip for each selected Shape, Text, Dousen, DousenPoint or Legend row.
 ''' </summary>
 Public Class LayerItem_SelectionSet
     Inherits LayerItemBase
@@ -90,8 +90,8 @@ Public Class LayerItem_SelectionSet
 
             'グリップを描く
             PBL.Color = Drawing.Color.White
-            ' GetGripPoints must return at least eight points.
-            For I1 As Integer = 0 To 7
+            ' GetGripPoints must return at least nine points; the ninth is the rotation grip.
+            For I1 As Integer = 0 To 8
                 gr.FillEllipse(SB0, GPS(I1).X - GripSize, GPS(I1).Y - GripSize, GripSize * 2, GripSize * 2)
                 gr.DrawEllipse(PBL, GPS(I1).X - GripSize, GPS(I1).Y - GripSize, GripSize * 2, GripSize * 2)
                 gr.DrawEllipse(Pens.Silver, GPS(I1).X - (GripSize + 1), GPS(I1).Y - (GripSize + 1), (GripSize + 1) * 2, (GripSize + 1) * 2)
@@ -99,7 +99,7 @@ Public Class LayerItem_SelectionSet
 
             ' Refilling after all the outlines puts blue over the inner half of each white ring
             ' and over the rings of any overlapping grip.
-            For I1 As Integer = 0 To 7
+            For I1 As Integer = 0 To 8
                 gr.FillEllipse(SB0, GPS(I1).X - GripSize, GPS(I1).Y - GripSize, GripSize * 2, GripSize * 2)
             Next
 

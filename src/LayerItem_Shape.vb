@@ -39,6 +39,7 @@ Public Class LayerItem_Shape
         Dim myFontStyle As FontStyle = FontStyle.Regular
 
 
+        Dim BaseTransform As Drawing2D.Matrix = gr.Transform
         For Each dr In StartUp.MSP.DSZ.Shape.DT_Shape.Select("", "[Shape_ZOrder] ASC,[Shape_ID] ASC")
 
             ' A row with a null type is skipped completely, including its text.
@@ -62,6 +63,10 @@ Public Class LayerItem_Shape
             Shape_Y = CSng(dr.Item("Shape_Y"))
             Shape_Width = CSng(dr.Item("Shape_Width"))
             Shape_Height = CSng(dr.Item("Shape_Height"))
+            '図形の中心で回転させる（文字も同じ回転で描く）
+            Dim RotateTransform As Drawing2D.Matrix = BaseTransform.Clone
+            RotateTransform.RotateAt(CSng(dr.Item("Shape_Rotation")), New PointF(Shape_X + Shape_Width / 2, Shape_Y + Shape_Height / 2))
+            gr.Transform = RotateTransform
 
             ' A NaN width or height gives the text a zero-size layout rectangle.
             If Shape_Width.ToString = "NaN" OrElse Shape_Height.ToString = "NaN" Then
@@ -168,6 +173,7 @@ Public Class LayerItem_Shape
             If Not IsNothing(FontBuf) Then FontBuf.Dispose() : FontBuf = Nothing
 
         Next
+        gr.Transform = BaseTransform
 
         ' Pen and brush are shared by all rows and released once, after the loop.
         myPen.Dispose()

@@ -87,7 +87,7 @@ Public Class LayerItem_Dousen
 
             ' Doubling single quotes keeps an ID containing an apostrophe from breaking the filter
             ' expression.
-            Dim PointRows() As DataRow = MSP.DSZ.Dousen.DT_Point.Select("[DousenID] = '" & Dousen_ID.Replace("'", "''") & "'")
+            Dim PointRows() As DataRow = MSP.DSZ.Dousen.DT_Point.Select("[DousenID] = '" & Dousen_ID.Replace("'", "''") & "'", "[Index] ASC")
             If PointRows.Length = 1 Then
                 ReDim PointF(1)
                 X = CSng(PointRows(0).Item("X"))

@@ -137,9 +137,9 @@ Public Class MSP_Dousen
     End Sub
 
     ''' <summary>
-    ''' TgtDousenID as passed is discarded and replaced by a fresh ID.
+    ''' TgtDousenID as passed is discarded and replaced by a fresh ID, which is handed back to the caller.
     ''' </summary>
-    Public Sub CopyDousen(ByVal srcDousenID As String, ByVal TgtDousenID As String)
+    Public Sub CopyDousen(ByVal srcDousenID As String, ByRef TgtDousenID As String)
 
         Dim DR_src As DataRow = DT_Dousen.Rows.Find(srcDousenID)
 
@@ -234,13 +234,13 @@ Public Class MSP_Dousen
         Dim NewIndex As Integer
 
         ' Example with points indexed 0..3: InsertIndex 1 renumbers them to 0,2,3,4 and the new
-        ' point takes 1. An InsertIndex of 3 or more falls to the last branch and appends at 4. -1
+        ' point takes 1; InsertIndex 3 puts it before the last point. 4 or more appends at 4. -1
         ' appends after the highest Index without renumbering.
         If DRs.Length = 0 Then
             NewIndex = 0
         ElseIf InsertIndex = -1 Then
             NewIndex = DRs(DRs.Length - 1)(clmPoint_Index) + 1
-        ElseIf InsertIndex < DRs.Length - 1 Then
+        ElseIf InsertIndex < DRs.Length Then
 
             For id As Integer = 0 To DRs.Length - 1
                 If id < InsertIndex Then

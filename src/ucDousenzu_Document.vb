@@ -332,6 +332,14 @@ Public Class ucDousenzu_Document
 
                 Case "Dousen"
 
+                    ' 動線も図形と同じく 20 ずらして複製し、複製を選択する
+                    Dim CopyDousenID As String = ""
+                    StartUp.MSP.DSZ.Dousen.CopyDousen(sel.DR.Item("ID").ToString, CopyDousenID)
+                    drCopyline = StartUp.MSP.DSZ.Dousen.DT_Dousen.Rows.Find(CopyDousenID)
+                    StartUp.MSP.DSZ.Dousen.MoveDousen(drCopyline, New SizeF(20, 20))
+                    sel.DR = drCopyline
+                    sel.Index = drCopyline.Table.Rows.IndexOf(drCopyline)
+
             End Select
 
             buffSet(icntr) = sel
