@@ -55,6 +55,7 @@ Public Class ucDousenzu_Document
     End Sub
 
     Private Sub ucZumenControl_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+        Me.Focus()
         _DSZ_Layout.MouseDown(sender, e)
     End Sub
 
