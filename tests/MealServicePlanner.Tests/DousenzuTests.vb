@@ -70,6 +70,7 @@ Public Class DousenzuTests
             Case "up" : L.MouseUp(StartUp.ucDSZ_DOC, e)
             Case "double" : L.MouseDoubleClick(StartUp.ucDSZ_DOC, e)
         End Select
+        Settle()
     End Sub
 
     Private Sub Click(x As Integer, y As Integer)
@@ -110,8 +111,9 @@ Public Class DousenzuTests
         Return seen
     End Function
 
-    Private Shared Sub ClickItem(item As ToolStripItem)
+    Private Sub ClickItem(item As ToolStripItem)
         GetType(ToolStripItem).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
+        Settle()
     End Sub
 
     Private Shared Function Menu(name As String) As ToolStripItem
