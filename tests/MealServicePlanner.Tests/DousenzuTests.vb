@@ -147,6 +147,7 @@ Public Class DousenzuTests
         ChooseLine("玉葱")
         Click(100, 300)
         Click(300, 300)
+        Click(300, 500)
         L.PreviewKeyDown(StartUp.ucDSZ_DOC, New PreviewKeyDownEventArgs(Keys.Escape))
         Dim id As String = StartUp.MSP.DSZ.Dousen.DT_Dousen.Rows(0)("ID").ToString
 
@@ -155,12 +156,16 @@ Public Class DousenzuTests
         Mouse("double", 200, 302)
         Mouse("up", 200, 302)
 
-        Assert.Equal({New PointF(100, 300), New PointF(200, 302), New PointF(300, 300)}, Points(id))
+        Assert.Equal({New PointF(100, 300), New PointF(200, 302), New PointF(300, 300), New PointF(300, 500)}, Points(id))
         Assert.True(StartUp.MSP.DSZ.Dousen.DT_Point.Rows.Cast(Of DataRow).All(Function(r) r("DousenID").ToString = id))
 
-        ' 追加した点を引っぱると、線はその点を通って描かれる（点の順に描く）
+        ' 追加した点を引っぱると、保存して開き直しても、線はその点を通って描かれる（点の順に描く）
         Drag(200, 302, 200, 400)
         Assert.Equal(New PointF(200, 400), Points(id)(1))
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
+        TestHost.CloseDialogsDuring(Sub() StartUp.MSP.SaveFile(path, False))
+        StartUp.MSP.Initialize()
+        TestHost.CloseDialogsDuring(Sub() StartUp.MSP.OpenFile(path))
         PaintLayer(L.LayerSet.Dousen)
         Assert.True(L.LayerSet.Dousen.IMG.GetPixel(150, 350).A > 0)
     End Sub
