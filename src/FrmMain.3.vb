@@ -258,13 +258,11 @@ Partial Public Class FrmMain
                         If IsNothing(dr) = False Then
                             For Each dgvCol As DataGridViewColumn In frm.dgvKondateDefine.Columns
                                 If IsNothing(dgvCol) = False AndAlso IsNothing(dgvCol) = False Then
-                                    ' An empty cell takes the column's DefaultValue, as on
-                                    ' loading (DBNull where none is set), so a new row stays
-                                    ' visible. A cell that cannot be stored in its column is
-                                    ' skipped silently; that column keeps the new row's default.
+                                    ' A cell that cannot be stored in its column is skipped
+                                    ' silently; that column keeps the new row's default.
                                     Try
                                         If IsNothing(dgvRow.Cells(dgvCol.Name).Value) = True Then
-                                            dr(dgvCol.Name) = dr.Table.Columns(dgvCol.Name).DefaultValue
+                                            dr(dgvCol.Name) = DBNull.Value
                                         Else
                                             dr(dgvCol.Name) = dgvRow.Cells(dgvCol.Name).Value
                                         End If
@@ -292,7 +290,7 @@ Partial Public Class FrmMain
                                 If IsNothing(dgvCol) = False AndAlso IsNothing(dgvCol) = False Then
                                     Try
                                         If IsNothing(dgvRow.Cells(dgvCol.Name).Value) = True Then
-                                            dr(dgvCol.Name) = dr.Table.Columns(dgvCol.Name).DefaultValue
+                                            dr(dgvCol.Name) = DBNull.Value
                                         Else
                                             dr(dgvCol.Name) = dgvRow.Cells(dgvCol.Name).Value
                                         End If

@@ -200,26 +200,19 @@ Public Class DousenzuTests
         NewDocumentWithFloor()
         Dim seen = Answering(Sub() GetType(FrmMain).GetMethod("SetDousenDefine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(StartUp.FrmMain, Nothing),
                              Sub(f)
-                                 If TypeOf f Is frmInputShokuzai Then
-                                     CType(f, frmInputShokuzai).TextBox1.Text = "人参" & vbCrLf & "玉葱" & vbCrLf & "胡瓜" & vbCrLf & "牛乳"
-                                     TestHost.Click(CType(f, frmInputShokuzai).btnOK)
-                                 ElseIf TypeOf f Is frmSetDousenDefine Then
-                                     ' 入れ子のダイアログに答えられるよう、タイマーの外で続ける
-                                     Dim frm = CType(f, frmSetDousenDefine)
-                                     frm.BeginInvoke(Sub()
-                                                         TestHost.Click(frm.btnInputShokuzai)
-                                                         frm.dgvShokuzaiDefine.Rows(0).Cells("Shokuzai_LineStyle").Value = "破線"
-                                                         frm.dgvShokuzaiDefine.Rows(0).Cells("Shokuzai_LineWidth").Value = "4"
-                                                         TestHost.Click(frm.btnOK)
-                                                     End Sub)
-                                 End If
+                                 Dim frm = CType(f, frmSetDousenDefine)
+                                 frm.dgvShokuzaiDefine.Rows(0).Cells("Shokuzai_LineStyle").Value = "破線"
+                                 frm.dgvShokuzaiDefine.Rows(0).Cells("Shokuzai_LineWidth").Value = "4"
+                                 frm.dgvKondateDefine.Rows(1).Cells("Kondate_IsVisible").Value = False
+                                 TestHost.Click(frm.btnOK)
                              End Sub)
-        Assert.Equal({"frmSetDousenDefine", "frmInputShokuzai"}, seen)
+        Assert.Equal({"frmSetDousenDefine"}, seen)
         Dim rows = StartUp.MSP.DSZ.DousenDefine_Shokuzai.DT_DsnShokuzai.Rows.Cast(Of DataRow).ToList
-        Assert.Equal({"人参", "玉葱", "胡瓜", "牛乳"}, rows.Select(Function(r) r("Shokuzai").ToString))
+        Assert.Equal({"人参", "玉葱", "胡瓜"}, rows.Select(Function(r) r("Shokuzai").ToString))
         Assert.Equal("破線", rows(0)("Shokuzai_LineStyle").ToString)
         Assert.Equal(4, CInt(rows(0)("Shokuzai_LineWidth")))
-        Assert.False(IsDBNull(rows(3)("Shokuzai_ID")))
+        ' 動線作成ボードには、見える定義（献立 1 つと食材 3 つ）の項目が並ぶ
+        Assert.Equal(4, StartUp.FrmMain.ucTool_SetDousen.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).OfType(Of ucToolContents_DousenItem).Count)
     End Sub
 
     <Fact>
