@@ -6,15 +6,9 @@ Imports System.IO
 Public Class DousenzuTests
     Implements IDisposable
 
-    ''' <summary>新規作成の「保存しますか」を出さずに、各テストを新しい文書で始め、終える</summary>
-    Public Sub New()
-        TestHost.Start()
-        StartUp.MSP.IsCheckFile = False
-    End Sub
-
+    ''' <summary>裏の再描画が終わってから次のテストへ</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Settle()
-        StartUp.MSP.IsCheckFile = False
     End Sub
 
     ''' <summary>裏で描いている再描画（bgwPaint）が終わるまで待つ。同じレイヤーに描くので、その後で描く</summary>
