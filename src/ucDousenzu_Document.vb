@@ -55,6 +55,7 @@ Public Class ucDousenzu_Document
     End Sub
 
     Private Sub ucZumenControl_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+        Me.Focus()
         _DSZ_Layout.MouseDown(sender, e)
     End Sub
 
@@ -331,6 +332,14 @@ Public Class ucDousenzu_Document
                     sel.Index = drCopyline.Table.Rows.IndexOf(drCopyline)
 
                 Case "Dousen"
+
+                    ' 動線も図形と同じく 20 ずらして複製し、複製を選択する
+                    Dim CopyDousenID As String = ""
+                    StartUp.MSP.DSZ.Dousen.CopyDousen(sel.DR.Item("ID").ToString, CopyDousenID)
+                    drCopyline = StartUp.MSP.DSZ.Dousen.DT_Dousen.Rows.Find(CopyDousenID)
+                    StartUp.MSP.DSZ.Dousen.MoveDousen(drCopyline, New SizeF(20, 20))
+                    sel.DR = drCopyline
+                    sel.Index = drCopyline.Table.Rows.IndexOf(drCopyline)
 
             End Select
 
