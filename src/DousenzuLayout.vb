@@ -863,6 +863,8 @@ Public Class DousenzuLayout
                                 ' configuration only when the dialog is accepted.
                                 MSP.CNF.CustomColors = ShapeDlg.ColorDialog1.CustomColors
                                 MSP.CNF.Save()
+                                ' ダイアログがボタンの離しを受けるため、ここで履歴に登録する
+                                MSP.HST.AddHistory(SystemMode.DSZ)
 
                             End If
 

@@ -12,6 +12,8 @@ Public Class frmSetDousenDefine
                 ' The hex text in Value is what CellFormatting reads back for existing rows.
                 ' Setting only BackColor would be overwritten on the next repaint.
                 dgvKondateDefine.Rows(e.RowIndex).Cells(targetColumnName).Value = General_Graphics.GetHexColor_fromColor(ColorDialog1.Color)
+                ' 編集中のセルにも新しい値を映す（映さないと、セルを離れたときに古い値が書き戻される）
+                dgvKondateDefine.RefreshEdit()
             End If
         End If
     End Sub
@@ -55,6 +57,8 @@ Public Class frmSetDousenDefine
             If ColorDialog1.ShowDialog() = DialogResult.OK Then
                 dgvShokuzaiDefine.Rows(e.RowIndex).Cells(targetColumnName).Style.BackColor = ColorDialog1.Color
                 dgvShokuzaiDefine.Rows(e.RowIndex).Cells(targetColumnName).Value = General_Graphics.GetHexColor_fromColor(ColorDialog1.Color)
+                ' 編集中のセルにも新しい値を映す（映さないと、セルを離れたときに古い値が書き戻される）
+                dgvShokuzaiDefine.RefreshEdit()
             End If
         End If
     End Sub

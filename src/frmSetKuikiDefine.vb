@@ -20,6 +20,8 @@ Public Class frmSetKuikiDefine
                 ' Formatting later rebuilds the style from this hex Value, so setting only the
                 ' style would be lost on repaint.
                 dgvKuikiDefine.Rows(e.RowIndex).Cells(cn).Value = GetHexColor_fromColor(ColorDialog1.Color)
+                ' 編集中のセルにも新しい値を映す（映さないと、セルを離れたときに古い値が書き戻される）
+                dgvKuikiDefine.RefreshEdit()
             End If
 
         End If
