@@ -231,6 +231,12 @@ Public Class DousenzuTests
         Assert.Equal({"frmSetShape"}, seen)
         Assert.Equal(5, CInt(shapes(0)("Shape_BorderWidth")))
         Assert.Equal("流し", StartUp.MSP.DSZ.Text.GetDR(shapes(0)("Shape_TextID"))("Text_String").ToString)
+
+        ' ダイアログでの変更も元に戻す・やり直すの一歩になる
+        StartUp.MSP.HST.UnDo()
+        Assert.NotEqual(5, CInt(StartUp.MSP.DSZ.Shape.DT_Shape.Rows(0)("Shape_BorderWidth")))
+        StartUp.MSP.HST.ReDo()
+        Assert.Equal(5, CInt(StartUp.MSP.DSZ.Shape.DT_Shape.Rows(0)("Shape_BorderWidth")))
     End Sub
 
     <Fact>
