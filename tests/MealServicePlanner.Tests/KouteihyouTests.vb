@@ -93,6 +93,23 @@ Public Class KouteihyouTests
         Return Items().Last
     End Function
 
+    ''' <summary>新規作成し、基本情報の 1 行目の ".." から、path に保存したサラダを referenceType の方法で適用する</summary>
+    Private Shared Function ApplyPastMenu(path As String, referenceType As Integer) As DataGridView
+        NewFile()
+        StartUp.MSP.SetUcBasicInfomation()
+        Dim grid As DataGridView = StartUp.FrmMain.UcBasicInformation.dgvKondateInfo
+        grid.CurrentCell = grid.Rows(0).Cells("Kondate")
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("KondateHistoryButton").Index, 0)})
+        Dim hist As frmKondateHistory = StartUp.FrmMain.UcBasicInformation.frmKondateHistory
+        hist.SetFilter("サラダ")
+        hist.cmbReferenceType.SelectedIndex = referenceType
+        Dim view As DataView = DirectCast(hist.DGV.DataSource, DataView)
+        hist.DGV.CurrentCell = hist.DGV.Rows(Enumerable.Range(0, view.Count).First(Function(i) view(i)("FilePath").ToString = path)).Cells(1)
+        TestHost.Click(hist.btnApplayKondate)
+        hist.Close()
+        Return grid
+    End Function
+
     <Fact>
     Public Sub BasicInformationInsertApplyAndCancel()
         NewFile()
@@ -131,19 +148,8 @@ Public Class KouteihyouTests
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
         TestHost.CloseDialogsDuring(Sub() StartUp.MSP.SaveFile(path, False))
 
-        NewFile()
-        StartUp.MSP.SetUcBasicInfomation()
         Dim UC As UcBasicInformation = StartUp.FrmMain.UcBasicInformation
-        Dim grid As DataGridView = UC.dgvKondateInfo
-        grid.CurrentCell = grid.Rows(0).Cells("Kondate")
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("KondateHistoryButton").Index, 0)})
-        Dim hist As frmKondateHistory = UC.frmKondateHistory
-        hist.SetFilter("サラダ")
-        Dim view As DataView = DirectCast(hist.DGV.DataSource, DataView)
-        Dim idx As Integer = Enumerable.Range(0, view.Count).First(Function(i) view(i)("FilePath").ToString = path)
-        hist.DGV.CurrentCell = hist.DGV.Rows(idx).Cells(1)
-        TestHost.Click(hist.btnApplayKondate)
-        hist.Close()
+        Dim grid As DataGridView = ApplyPastMenu(path, 0)
         Assert.Equal("サラダ", grid.Rows(0).Cells("Kondate").Value)
         Assert.Equal(path, grid.Rows(0).Cells("ReferenceFilePath").Value)
 
@@ -346,18 +352,8 @@ Public Class KouteihyouTests
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
         TestHost.CloseDialogsDuring(Sub() StartUp.MSP.SaveFile(path, False))
 
-        NewFile()
-        StartUp.MSP.SetUcBasicInfomation()
         Dim UC As UcBasicInformation = StartUp.FrmMain.UcBasicInformation
-        Dim grid As DataGridView = UC.dgvKondateInfo
-        grid.CurrentCell = grid.Rows(0).Cells("Kondate")
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("KondateHistoryButton").Index, 0)})
-        Dim hist As frmKondateHistory = UC.frmKondateHistory
-        hist.cmbReferenceType.SelectedIndex = 1
-        Dim view As DataView = DirectCast(hist.DGV.DataSource, DataView)
-        hist.DGV.CurrentCell = hist.DGV.Rows(Enumerable.Range(0, view.Count).First(Function(i) view(i)("FilePath").ToString = path)).Cells(1)
-        TestHost.Click(hist.btnApplayKondate)
-        hist.Close()
+        ApplyPastMenu(path, 1)
 
         ' 情報のみの適用は参照ファイルを持たず、献立と食材が動線の定義に入る
         TestHost.CloseDialogsDuring(Sub() TestHost.Click(UC.btnApply))
