@@ -35,8 +35,10 @@ Public Class frmSetLabelDefine
       Dim s As String = Me.dgvLabelDefine.Columns(e.ColumnIndex).Name
       Dim scolor As System.Drawing.Color
 
-      ' The new-row placeholder has no stored value, so its cell style colour is shown and written
-      ' back as hex. An alpha of 0 means no colour was set, so white is used.
+      ' The new-row placeholder has no stored value, so its cell style colour is shown as hex. An
+      ' alpha of 0 means no colour was set, so white is used. Only the shown value is set: Mono reads
+      ' a new-row cell back as empty, so writing its Value would count as a change and repaint it
+      ' without end.
       If (Me.dgvLabelDefine.Rows(e.RowIndex).IsNewRow) Then
         scolor = Me.dgvLabelDefine.Rows(e.RowIndex).Cells(s).Style.BackColor
 
@@ -44,7 +46,7 @@ Public Class frmSetLabelDefine
           scolor = System.Drawing.Color.White
         End If
 
-        Me.dgvLabelDefine(e.ColumnIndex, e.RowIndex).Value = General_Graphics.GetHexColor_fromColor(scolor)
+        e.Value = General_Graphics.GetHexColor_fromColor(scolor)
 
       Else
         scolor = General_Graphics.GetColor_fromHexColor(Me.dgvLabelDefine(e.ColumnIndex, e.RowIndex).Value)
@@ -67,7 +69,9 @@ Public Class frmSetLabelDefine
   End Sub
 
   Private Sub frmSetLabelDefine_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
+    ' Mono adds the new row while the grid is shown, and its first cell stays in edit with the empty
+    ' value the new row had; the editor is refreshed so it keeps the default it was given.
+    Me.dgvLabelDefine.RefreshEdit()
   End Sub
 
   Private Sub dgvLabelDefine_DefaultValuesNeeded(sender As Object, e As DataGridViewRowEventArgs) Handles dgvLabelDefine.DefaultValuesNeeded
@@ -85,6 +89,13 @@ Public Class frmSetLabelDefine
     e.Row.Cells("LineColor").Style.BackColor = General_Graphics.GetColor_fromHexColor(e.Row.Cells("LineColor").Value)
 
 
+  End Sub
+
+  Private Sub dgvLabelDefine_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgvLabelDefine.RowEnter
+    ' Mono raises no DefaultValuesNeeded, so the new row also gets its defaults when it is entered.
+    If (Me.dgvLabelDefine.Rows(e.RowIndex).IsNewRow) Then
+      dgvLabelDefine_DefaultValuesNeeded(sender, New DataGridViewRowEventArgs(Me.dgvLabelDefine.Rows(e.RowIndex)))
+    End If
   End Sub
 
   Private Sub btnDeleteRow_Click(sender As Object, e As EventArgs) Handles btnDeleteRow.Click

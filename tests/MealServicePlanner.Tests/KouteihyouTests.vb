@@ -66,7 +66,7 @@ Public Class KouteihyouTests
     End Sub
 
     ''' <summary>処理の間に開いたモーダルなフォーム T に onShown を一度だけ行う（OK を押すなど）</summary>
-    Private Shared Sub During(Of T As Form)(action As Action, onShown As Action(Of T))
+    Friend Shared Sub During(Of T As Form)(action As Action, onShown As Action(Of T))
         Dim done As Boolean = False
         Using tmr As New System.Windows.Forms.Timer() With {.Interval = 200}
             AddHandler tmr.Tick, Sub()
@@ -257,7 +257,7 @@ Public Class KouteihyouTests
                                          TestHost.Click(f.btnOK)
                                      End Sub)
         Dim defs As DataRow() = StartUp.MSP.KTH.LabelDefine.DT_LabelDefine.Select("LabelType <> ''")
-        Assert.Equal(2, defs.Length)
+        Assert.Equal(3, defs.Length) ' Mono が開くときに加える空の行も既定値を持つ
         Assert.DoesNotContain("", defs.Select(Function(d) d("ID").ToString))
         Dim id As String = defs.Single(Function(d) d("LabelText").ToString = "洗浄")("ID").ToString
         TestHost.Click(AllControls(Of ucToolContents_LabelItem)(StartUp.FrmMain.UcTool_CreateLabel).Single(Function(c) c.LabelDefineID = id))
