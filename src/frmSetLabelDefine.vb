@@ -22,6 +22,8 @@ Public Class frmSetLabelDefine
         Me.dgvLabelDefine.Rows(e.RowIndex).Cells(s).Style.BackColor = Me.ColorDialog1.Color
         ' Style colour and hex value are set together to stay in step.
         Me.dgvLabelDefine.Rows(e.RowIndex).Cells(s).Value = General_Graphics.GetHexColor_fromColor(Me.ColorDialog1.Color)
+        ' 編集中のセルにも新しい値を映す（映さないと、セルを離れたときに古い値が書き戻される）
+        Me.dgvLabelDefine.RefreshEdit()
       End If
     End If
 
