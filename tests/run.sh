@@ -3,7 +3,7 @@
 set -u
 cd "$(dirname "$0")/.."
 dotnet build tests/MealServicePlanner.Tests -nologo -v q || exit 1
-out=$(MONO_IOMAP=all LANG=ja_JP.UTF-8 xvfb-run -a -s "-screen 0 1600x1000x24" mono --debug \
+out=$(MONO_IOMAP=all LANG=ja_JP.UTF-8 timeout 900 xvfb-run -a -s "-screen 0 1600x1000x24" mono --debug \
   tests/MealServicePlanner.Tests/bin/Debug/net48/MealServicePlanner.Tests.exe \
   ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe 2>&1)
 rc=$?

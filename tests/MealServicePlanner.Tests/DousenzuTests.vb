@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 
 ''' <summary>
 ''' 動線図の仕事：図面を開き、基準尺度、動線定義、動線、図形、選択と編集、凡例、表示（ライセンス確認の後ろで）
@@ -85,24 +85,8 @@ Public Class DousenzuTests
         StartUp.FrmMain.ItemClick_DousenItem(New ucToolContents_DousenItem With {.DousenDefineID = id}, EventArgs.Empty)
     End Sub
 
-    ''' <summary>処理の間に開いたモーダルなダイアログに、一度ずつ answer で答える（入れ子のダイアログにも）</summary>
     Private Function Answering(action As Action, answer As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
-        Using tmr As New System.Windows.Forms.Timer() With {.Interval = 200}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                         If Not known.Contains(f) AndAlso f.Modal Then
-                                             known.Add(f)
-                                             seen.Add(f.GetType.Name)
-                                             answer(f)
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            action()
-        End Using
-        Return seen
+        Return TestHost.CloseDialogsDuring(action, answer)
     End Function
 
     Private Sub ClickItem(item As ToolStripItem)

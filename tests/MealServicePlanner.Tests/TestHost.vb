@@ -47,23 +47,28 @@ Public Module TestHost
     End Sub
 
     ''' <summary>
-    ''' 処理の間に開いたモーダルなダイアログ（メッセージボックスなど）を閉じ、その文言を返す
+    ''' 処理の間に開いたモーダルなダイアログ（メッセージボックスなど）に一度ずつ answer で答え（既定は閉じる）、その型名を返す
     ''' </summary>
-    Public Function CloseDialogsDuring(action As Action) As List(Of String)
-        Dim closed As New List(Of String)
+    Public Function CloseDialogsDuring(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Using tmr As New System.Windows.Forms.Timer() With {.Interval = 200}
             AddHandler tmr.Tick, Sub()
                                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
                                          If Not known.Contains(f) AndAlso f.Modal Then
-                                             closed.Add(f.Text & ":" & String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-                                             f.Close()
+                                             seen.Add(f.GetType.Name)
+                                             If answer Is Nothing Then
+                                                 f.Close() '閉じるまで毎回試す
+                                             Else
+                                                 known.Add(f)
+                                                 answer(f)
+                                             End If
                                          End If
                                      Next
                                  End Sub
             tmr.Start()
             action()
         End Using
-        Return closed
+        Return seen
     End Function
 End Module
