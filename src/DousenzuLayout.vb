@@ -658,8 +658,11 @@ Public Class DousenzuLayout
 
             Next
 
-            ' The selection is cleared afterwards so no removed row stays selected.
+            ' The selection is cleared afterwards so no removed row stays selected, and a grip mode
+            ' set by hovering over it returns to the mode it replaced.
             .ArySelectionSet = {}
+            .ActiveControlMode = .LastControlMode
+            Call SetCursor(MSP.ucDSZ_DOC)
         End With
     End Sub
 

@@ -826,6 +826,7 @@ Public Class KouteihyouLayout
                         End If
                         ActSelectionSet.DR("StartTime") = startTime
                         ActSelectionSet.DR("EndTime") = endTime
+                        ActSelectionSet.Rect = MSP.KTH.KouteihyouArea.GetRectangle(ActSelectionSet.StaffRowIndex, ActSelectionSet.ConcatRowCount, startTime, endTime, MSP.KTH.HinagataInfo)
                         SetSelectionGripPoints_KouteiItem(ActSelectionSet, DisplaySet)
                         FrmMain.tsStatus_MainLabel.Text = startTime.ToShortTimeString & " - " & endTime.ToShortTimeString
                         statusUD = True

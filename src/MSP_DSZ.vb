@@ -43,7 +43,7 @@ Public Class LayerItem_Dousen
         Dim PointF() As PointF = {}
 
         Dim GP As Drawing2D.GraphicsPath = New GraphicsPath
-        For Each DR As DataRow In MSP.DSZ.Dousen.DT_Dousen.Rows
+        For Each DR As DataRow In MSP.DSZ.Dousen.DT_Dousen.Select("", "[ZOrder] ASC,[ID] ASC")
             Dousen_ID = CStr(DR.Item("ID"))
             Dousen_DfnID = CStr(DR.Item("DefineID"))
 

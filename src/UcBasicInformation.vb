@@ -51,11 +51,11 @@ Public Class UcBasicInformation
                 Exit Sub
             End If
         End If
-        StartUp.MSP.ApplyBasicInfomation()
-        ' Both flags are cleared only after the apply has run. Exiting early on a warning or a
-        ' "No" keeps them set.
+        ' Both flags are cleared just before the apply, which can switch tabs. Exiting early on a
+        ' warning or a "No" keeps them set.
         IsDeletedRowdata = False
         IsChanged = False
+        StartUp.MSP.ApplyBasicInfomation()
         ' Applying can move the working hours (the message cites merging past menus). The fields
         ' are reloaded from HinagataInfo so the screen shows the stored times.
         If startDateTime <> StartUp.MSP.KTH.HinagataInfo.WorkTime_Start OrElse

@@ -46,7 +46,9 @@ Public Class frmSecurityLicenseInfo
             If Not System.IO.Directory.Exists(DummyDir) Then
                 Directory.CreateDirectory(DummyDir)
             End If
-            File.Copy(SecDir & "\" & SEC.iniName, DummyDir & "\" & SEC.iniName, True)
+            If File.Exists(SecDir & "\" & SEC.iniName) Then
+                File.Copy(SecDir & "\" & SEC.iniName, DummyDir & "\" & SEC.iniName, True)
+            End If
         End If
 
     End Sub

@@ -83,4 +83,11 @@ Public Class frmSetKuikiDefine
 
 
     End Sub
+
+    Private Sub dgvKuikiDefine_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgvKuikiDefine.RowEnter
+        ' Mono raises no DefaultValuesNeeded, so the new row also gets its defaults when it is entered.
+        If dgvKuikiDefine.Rows(e.RowIndex).IsNewRow Then
+            dgvKuikiDefine_DefaultValuesNeeded(sender, New DataGridViewRowEventArgs(dgvKuikiDefine.Rows(e.RowIndex)))
+        End If
+    End Sub
 End Class

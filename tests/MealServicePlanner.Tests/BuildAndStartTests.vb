@@ -18,6 +18,30 @@ Public Class BuildAndStartTests
     End Sub
 
     <Fact>
+    Public Sub RefusedLicenceFileLeavesTheDialogOpen()
+        TestHost.Start()
+        Dim lic As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".lic")
+        File.WriteAllLines(lic, {"MealServicePlanner LicenseFile 12345678901234567", "x"})
+        Using frm As New frmSecurityLicenseInfo(StartUp.MSP.IniDirectory)
+            ' Activation：ファイルを開くダイアログで作ったファイルを選び、拒まれた知らせを閉じる
+            Dim shown As List(Of String) = TestHost.CloseDialogsDuring(
+                Sub() TestHost.Click(frm.btnOpenLicenseFile),
+                Sub(f)
+                    Dim open As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Open")
+                    If open Is Nothing Then
+                        f.Close()
+                    Else
+                        f.Controls.OfType(Of ComboBox).Single(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = lic
+                        TestHost.Click(open)
+                    End If
+                End Sub)
+            Assert.Equal(2, shown.Count)
+            Assert.False(frm.IsDisposed)
+            Assert.Equal("NG", frm.SEC.CheckStatus)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IniFileWritesAndReadsBack()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N"), "T.ini")
         Dim ini As New IniFile8.IniFile(path)

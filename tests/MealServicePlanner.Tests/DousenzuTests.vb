@@ -256,9 +256,37 @@ Public Class DousenzuTests
         ClickItem(Menu("tsmnuDelete"))
         Assert.Equal(0, StartUp.MSP.DSZ.Dousen.DT_Dousen.Rows.Count)
         Assert.Equal(0, StartUp.MSP.DSZ.Dousen.DT_Point.Rows.Count)
+        ' グリップの上にポインターを置いたまま削除しても、次のクリックで残りの図形を選べる
         Click(350, 280)
+        Mouse("move", 400, 310, MouseButtons.None)
         ClickItem(Menu("tsmnuDelete"))
         Assert.Equal(1, StartUp.MSP.DSZ.Shape.DT_Shape.Rows.Count)
+        Click(190, 310)
+        Assert.Same(first, L.ArySelectionSet.Single.DR)
+    End Sub
+
+    <Fact>
+    Public Sub LineBroughtToFrontIsDrawnOnTop()
+        NewDocumentWithFloor()
+        Dim defs As DataTable = StartUp.MSP.DSZ.DousenDefine_Shokuzai.DT_DsnShokuzai
+        defs.Select("[Shokuzai] = '人参'")(0)("Shokuzai_LineColor") = "#FFFF0000"
+        defs.Select("[Shokuzai] = '玉葱'")(0)("Shokuzai_LineColor") = "#FF0000FF"
+        ChooseLine("人参")
+        Click(100, 450)
+        Click(400, 450)
+        L.PreviewKeyDown(StartUp.ucDSZ_DOC, New PreviewKeyDownEventArgs(Keys.Escape))
+        ChooseLine("玉葱")
+        Click(250, 350)
+        Click(250, 550)
+        L.PreviewKeyDown(StartUp.ucDSZ_DOC, New PreviewKeyDownEventArgs(Keys.Escape))
+
+        ' 下の線（人参）を選んで最前面へ：交わる点は人参の色で描かれる
+        L.ActiveControlMode = DousenzuLayout.ControlMode.Pointer
+        L.LastControlMode = DousenzuLayout.ControlMode.Pointer
+        Click(150, 450)
+        ClickItem(Menu("tsmnuBringToFlont"))
+        PaintLayer(L.LayerSet.Dousen)
+        Assert.Equal(Color.Red.ToArgb, L.LayerSet.Dousen.IMG.GetPixel(250, 450).ToArgb)
     End Sub
 
     <Fact>

@@ -211,6 +211,12 @@ Public Class KouteihyouTests
         Assert.True(CDate(task("EndTime")) >= StartUp.MSP.KTH.HinagataInfo.WorkTime_Start.AddMinutes(90))
         Assert.Equal(1, CInt(task("StaffRowIndex")))
         Assert.Equal("工程", task("Caption"))
+
+        ' 加えたばかりの工程の、描かれた右のグリップを引くと、その工程が伸びる
+        Dim r As RectangleF = StartUp.MSP.KTH.KouteihyouArea.GetRectangle(1, 1, CDate(task("StartTime")), CDate(task("EndTime")), StartUp.MSP.KTH.HinagataInfo)
+        Drag(New Point(CInt(r.Right), CInt(r.Y + r.Height / 2)), At(1, 150))
+        Assert.Single(Items())
+        Assert.True(CDate(task("EndTime")) >= StartUp.MSP.KTH.HinagataInfo.WorkTime_Start.AddMinutes(150))
     End Sub
 
     <Fact>
@@ -288,16 +294,21 @@ Public Class KouteihyouTests
         NewChart()
         During(Of frmSetKuikiDefine)(Sub() TestHost.Click(StartUp.FrmMain.UcTool_EditKuikiDefine),
                                      Sub(f)
-                                         f.dgvKuikiDefine.Rows.Add(Nothing, "汚染", "#FFFF0000", True)
+                                         ' 新しい行に名前だけを入力する（背景色と凡例は既定値）
+                                         f.dgvKuikiDefine.CurrentCell = f.dgvKuikiDefine.Rows(f.dgvKuikiDefine.NewRowIndex).Cells("Caption")
+                                         f.dgvKuikiDefine.BeginEdit(True)
+                                         f.dgvKuikiDefine.EditingControl.Text = "汚染"
+                                         f.dgvKuikiDefine.EndEdit()
                                          TestHost.Click(f.btnOK)
                                      End Sub)
+        Dim def As DataRow = StartUp.MSP.KTH.KuikiDefine.DT_KuikiDefine.Select("[Caption] = '汚染'").Single
+        Assert.Equal("#FF000000", def("BackColor"))
+        Assert.True(CBool(def("IsLegendItem")))
         Dim task As DataRow = AddTask(0, 60, 120)
-        Dim tool As ucToolContents_KuikiItem = AllControls(Of ucToolContents_KuikiItem)(StartUp.FrmMain.UcTool_CreateKuiki).First
-        TestHost.Click(tool)
+        TestHost.Click(AllControls(Of ucToolContents_KuikiItem)(StartUp.FrmMain.UcTool_CreateKuiki).Single(Function(c) c.KuikiDefineID = def("ID").ToString))
         Mouse("MouseDown", At(0, 90))
         Mouse("MouseUp", At(0, 90))
-        Assert.Equal(tool.KuikiDefineID, task("Kuiki"))
-        Assert.Equal("#FFFF0000", StartUp.MSP.KTH.KuikiDefine.GetBackColor(task("Kuiki").ToString))
+        Assert.Equal(def("ID"), task("Kuiki"))
     End Sub
 
     <Fact>

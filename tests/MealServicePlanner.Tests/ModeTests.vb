@@ -53,7 +53,12 @@ Public Class ModeTests
         TestHost.NewDocumentWithMenus("カレー|人参|田中")
         SelectTab(StartUp.FrmMain.tbpKouteihytou)
         SelectTab(StartUp.FrmMain.tbpBasicInformation)
-        TestHost.CloseDialogsDuring(Sub() TestHost.Click(StartUp.FrmMain.UcBasicInformation.btnApply))
+        ' 表示中のように、タブの切り替えで Selecting が起きるようにし、基本情報を編集してから適用する
+        Assert.NotEqual(IntPtr.Zero, StartUp.FrmMain.tbcMain.Handle)
+        StartUp.FrmMain.UcBasicInformation.IsChanged = True
+        Dim shown As List(Of String) = TestHost.CloseDialogsDuring(Sub() TestHost.Click(StartUp.FrmMain.UcBasicInformation.btnApply))
         Assert.Same(StartUp.FrmMain.tbpKouteihytou, StartUp.FrmMain.tbcMain.SelectedTab)
+        Assert.Single(shown) ' 適用したという知らせだけで、変更を捨てるかは尋ねない
+        Assert.False(StartUp.FrmMain.UcBasicInformation.IsChanged)
     End Sub
 End Class
