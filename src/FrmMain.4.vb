@@ -336,10 +336,6 @@ Partial Public Class FrmMain
         End Using
     End Sub
 
-    Private Sub UcToolPrintKouteihyou_ItemClick(sender As Object, e As EventArgs) Handles UcToolPrintKouteihyou.ItemClick
-        tsmFile_Print_Click(sender, e)
-    End Sub
-
     Private Sub tbcMain_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tbcMain.SelectedIndexChanged
         ' SelectedIndex is -1 when no tab is selected.
         If tbcMain.SelectedIndex >= 0 Then

@@ -68,16 +68,12 @@ Public Class ucToolContents_HinagataInfo
                         FRM.cmbTimeDisplayInterval.SelectedIndex = 0
                     End If
 
-                    ' The ID, Kondate, Shokuzai and Staffs cells are filled from each saved row.
+                    ' Only the Kondate and Staffs cells are filled from each saved row.
                     For Each DR As DataRow In .DT_KondateStaffs.Rows
                         Dim DGVRow As New DataGridViewRow
                         Dim cellIdx As Integer
                         DGVRow.CreateCells(FRM.dgvKondateStaff)
 
-                        cellIdx = FRM.dgvKondateStaff.Columns("KondateID").Index
-                        DGVRow.Cells(cellIdx).Value = DR("KondateID").ToString
-                        cellIdx = FRM.dgvKondateStaff.Columns("Shokuzai").Index
-                        DGVRow.Cells(cellIdx).Value = DR("Shokuzai").ToString
                         cellIdx = FRM.dgvKondateStaff.Columns("Kondate").Index
                         DGVRow.Cells(cellIdx).Value = DR("Kondate").ToString
                         cellIdx = FRM.dgvKondateStaff.Columns("Staffs").Index
@@ -135,7 +131,6 @@ Public Class ucToolContents_HinagataInfo
                                     End If
                                 End If
                             Next
-                            If DR("KondateID").ToString = "" Then DR("KondateID") = StartUp.MSP.DSZ.DousenDefine_Kondate.GetNewID
                             .DT_KondateStaffs.Rows.Add(DR)
 
                             DRDD.Item("Kondate_ID") = StartUp.MSP.DSZ.DousenDefine_Kondate.GetNewID
@@ -150,7 +145,7 @@ Public Class ucToolContents_HinagataInfo
                     For Each KDR As DataRow In .DT_KondateStaffs.Rows
                         Dim Kondate As String = KDR.Item("Kondate").ToString
                         Dim IsAllergyFriendly As Boolean = KDR.Item("IsAllergyFriendly").ToString
-                        StartUp.MSP.DSZ.DousenDefine_Kondate.AddDR(KDR.Item("KondateID").ToString, Kondate, IsAllergyFriendly)
+                        StartUp.MSP.DSZ.DousenDefine_Kondate.AddDR(Kondate, IsAllergyFriendly)
                     Next
 
                     '' 新規作成フラグ：偽

@@ -42,6 +42,46 @@ Public Class BuildAndStartTests
     End Sub
 
     <Fact>
+    Public Sub ExitAsksToSaveThenRemovesTheTempFolder()
+        TestHost.NewDocumentWithMenus("カレー|人参|田中")
+        Dim frm As FrmMain = StartUp.FrmMain
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
+        TestHost.CloseDialogsDuring(Sub() StartUp.MSP.SaveFile(path, False))
+        Assert.True(Directory.Exists(StartUp.MSP.AppTempDirectory))
+        ' ファイル > 終了 の Close が起こすイベントを、プロセスを終えずに順に起こす
+        Dim raise = Sub(name As String, e As EventArgs) GetType(Form).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {e})
+        Dim closing = Function(button As String) As Boolean
+                          Dim e As New FormClosingEventArgs(CloseReason.UserClosing, False)
+                          Dim shown As List(Of String) = TestHost.CloseDialogsDuring(Sub() raise("OnFormClosing", e), Sub(f) TestHost.Click(f.Controls.Find(button, True).Single))
+                          Assert.Equal({"frmSaveAlartDialog"}, shown)
+                          Return e.Cancel
+                      End Function
+        Assert.True(closing("btnCancel"))
+        Assert.False(closing("btnNo"))
+        Try
+            raise("OnClosed", EventArgs.Empty)
+            Assert.False(Directory.Exists(StartUp.MSP.AppTempDirectory))
+        Finally
+            StartUp.MSP.IsCloseMainWindow = False
+            frm.WindowState = FormWindowState.Normal
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VersionDialogShowsTitleAndVersion()
+        TestHost.Start()
+        Dim text As String = Nothing
+        KouteihyouTests.During(Of VersionInfoForm)(Sub() StartUp.FrmMain.mnuVersionInfo.PerformClick(),
+                                                   Sub(f)
+                                                       text = f.Controls.OfType(Of Label).Single.Text
+                                                       f.Close()
+                                                   End Sub)
+        Dim program As Reflection.Assembly = GetType(MealServicePlanner).Assembly
+        Assert.Contains(program.GetCustomAttributes(GetType(Reflection.AssemblyTitleAttribute), False).Cast(Of Reflection.AssemblyTitleAttribute).Single.Title, text)
+        Assert.Contains(program.GetName.Version.ToString, text)
+    End Sub
+
+    <Fact>
     Public Sub IniFileWritesAndReadsBack()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N"), "T.ini")
         Dim ini As New IniFile8.IniFile(path)

@@ -327,37 +327,6 @@ Public Class KouteihyouTests
     End Sub
 
     <Fact>
-    Public Sub HinagataBoardKeepsMenuIDsAndTasks()
-        NewChart()
-        Dim task As DataRow = AddTask(2, 60, 120)
-        Dim HI As MSP_HinagataInfo = StartUp.MSP.KTH.HinagataInfo
-        Dim before As String() = HI.DT_KondateStaffs.Select().Select(Function(r) r("KondateID").ToString & "|" & r("Shokuzai").ToString).ToArray
-        During(Of frmHinagartaInfo)(Sub() TestHost.Click(StartUp.FrmMain.ucToolContents_HinagataInfo.btnCreateNew),
-                                    Sub(f)
-                                        f.dgvKondateStaff.Rows.Add(Nothing, "汁", "豆腐", "伊藤")
-                                        TestHost.Click(f.btnOK)
-                                    End Sub)
-        Dim rows As DataRow() = HI.DT_KondateStaffs.Select()
-        Assert.Equal(3, rows.Length)
-        Assert.Equal(rows.Select(Function(r) r("KondateID").ToString), StartUp.MSP.DSZ.DousenDefine_Kondate.DT_DsnKondate.Select().Select(Function(r) r("Kondate_ID").ToString))
-        Assert.Equal(before, rows.Take(2).Select(Function(r) r("KondateID").ToString & "|" & r("Shokuzai").ToString))
-        Assert.DoesNotContain("", rows.Select(Function(r) r("KondateID").ToString))
-
-        ' 次の 適用する の後も、工程は同じ献立・担当の行に残る
-        StartUp.MSP.SetUcBasicInfomation()
-        TestHost.CloseDialogsDuring(Sub() TestHost.Click(StartUp.FrmMain.UcBasicInformation.btnApply))
-        Assert.Equal(DataRowState.Added, task.RowState)
-        Assert.Equal(2, CInt(task("StaffRowIndex")))
-    End Sub
-
-    <Fact>
-    Public Sub PrintToolItemOpensThePrintPreview()
-        NewChart()
-        Dim shown As List(Of String) = TestHost.CloseDialogsDuring(Sub() TestHost.Click(StartUp.FrmMain.UcToolPrintKouteihyou))
-        Assert.NotEmpty(shown)
-    End Sub
-
-    <Fact>
     Public Sub PastMenuInfoOnlyGetsItsOwnFlowLineMenu()
         NewChart()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "msp_" & Guid.NewGuid.ToString("N") & ".mspf")
