@@ -726,8 +726,8 @@ Public Module CheckLine
             KYORI_Y = 0
             PCI_KonPath = dtpPCInLine
 
-            If Val(DT.Rows(ix)(clmLon)) = CheckLon Then
-                If Val(DT.Rows(ix)(clmLat)) >= CheckLat Then    '格子線上のY軸とPCのY軸が等しい場合で、かつPCのX軸が格子線上のX軸より小さい場合
+            If Val(DT.Rows(ix)(clmLat)) = CheckLat Then
+                If Val(DT.Rows(ix)(clmLon)) >= CheckLon Then    '格子線上のY軸とPCのY軸が等しい場合で、かつPCのX軸が格子線上のX軸より小さい場合
 
                     If ix = 0 Then
                         PCX1 = Val(DT.Rows(kk)(clmLon))
