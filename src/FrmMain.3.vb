@@ -53,6 +53,8 @@ Partial Public Class FrmMain
         '平面図設定ボードのカテゴリに、新規カテゴリ定義ボードを追加
         UcTool_CreateLabel.AddToolItem(ucTool_EditLabelDefine)
 
+        RemoveHandler UcTool_CreateLabel.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
+        RemoveHandler ucTool_EditLabelDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler UcTool_CreateLabel.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler ucTool_EditLabelDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
 
@@ -96,6 +98,8 @@ Partial Public Class FrmMain
         ucTool_SetDousen.RemoveTools()
         ucTool_SetDousen.AddToolItem(ucTool_EditDousenDefine)
 
+        RemoveHandler ucTool_SetDousen.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
+        RemoveHandler ucTool_EditDousenDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler ucTool_SetDousen.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler ucTool_EditDousenDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
 
