@@ -240,6 +240,8 @@ Partial Public Class FrmMain
         UcTool_CreateKuiki.RemoveTools()
         ' The edit entry is added first, before one item per area definition.
         UcTool_CreateKuiki.AddToolItem(Me.UcTool_EditKuikiDefine)
+        RemoveHandler UcTool_CreateKuiki.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
+        RemoveHandler UcTool_EditKuikiDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler UcTool_CreateKuiki.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         AddHandler UcTool_EditKuikiDefine.PreviewKeyDown, AddressOf ucTool_PreviewKeyDown
         For Each DR As DataRow In StartUp.MSP.KTH.KuikiDefine.DT_KuikiDefine.Rows
@@ -430,7 +432,7 @@ Partial Public Class FrmMain
             End If
         End If
         '描画するイメージの大きさ
-        Dim imgWidth As Integer = Me.tbcMain.ImageList.ImageSize.Width
+        Dim imgWidth As Integer = If(Me.tbcMain.ImageList IsNot Nothing, Me.tbcMain.ImageList.ImageSize.Width, 0)
         '描画する位置
         Dim imgLeft As Integer = rotRect.Left + 16
         ' The image is centred across the tab's width, so a 16-pixel image in a 30-pixel tab has a
