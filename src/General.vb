@@ -24,7 +24,7 @@ Public Module General
         Dim blnIsOK As Boolean = True
 
         For i As Integer = 0 To FileName.Length - 1
-            If Array.IndexOf(invalidChars, FileName.Substring(i, 1)) > -1 Then
+            If Array.IndexOf(invalidChars, FileName.Chars(i)) > -1 Then
                 blnIsOK = False
                 Exit For
             End If
@@ -380,40 +380,44 @@ Public Module General
         '解凍したファイルにストリームするファイルを開く
         Dim outFS As New System.IO.FileStream(SavePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-        'データはメモリを介してコピーされる
-        Dim buffer As Byte() = New Byte(&H400) {}
-        While True
-            Dim readSize As Integer = gzfs.Read(buffer, 0, buffer.Length)
-            If readSize = 0 Then
-                Exit While
-            End If
+        Try
+            'データはメモリを介してコピーされる
+            Dim buffer As Byte() = New Byte(&H400) {}
+            While True
+                Dim readSize As Integer = gzfs.Read(buffer, 0, buffer.Length)
+                If readSize = 0 Then
+                    Exit While
+                End If
 
-            outFS.Write(buffer, 0, readSize)
-        End While
-
-        'すべてのStreamを閉じる
-        outFS.Close()
-        gfs.Close()
-        gzfs.Close()
+                outFS.Write(buffer, 0, readSize)
+            End While
+        Finally
+            'すべてのStreamを閉じる
+            outFS.Close()
+            gfs.Close()
+            gzfs.Close()
+        End Try
     End Sub
 
     Public Sub Open_Gzip(FilePath As String, SavePath As String)
         Dim gfs As New System.IO.FileStream(FilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         Dim gzfs As New System.IO.Compression.GZipStream(gfs, System.IO.Compression.CompressionMode.Decompress)
         Dim outFS As New System.IO.FileStream(SavePath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-        Dim buffer As Byte() = New Byte(&H400) {}
-        While True
-            Dim readSize As Integer = gzfs.Read(buffer, 0, buffer.Length)
-            If readSize = 0 Then
-                Exit While
-            End If
+        Try
+            Dim buffer As Byte() = New Byte(&H400) {}
+            While True
+                Dim readSize As Integer = gzfs.Read(buffer, 0, buffer.Length)
+                If readSize = 0 Then
+                    Exit While
+                End If
 
-            outFS.Write(buffer, 0, readSize)
-        End While
-
-        outFS.Close()
-        gfs.Close()
-        gzfs.Close()
+                outFS.Write(buffer, 0, readSize)
+            End While
+        Finally
+            outFS.Close()
+            gfs.Close()
+            gzfs.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -425,10 +429,15 @@ Public Module General
         Dim gzfs As New System.IO.Compression.GZipStream(gfs, System.IO.Compression.CompressionMode.Decompress)
         Dim outFS As New System.IO.FileStream(SavePath, System.IO.FileMode.Create, System.IO.FileAccess.Write) '解凍したファイル
 
-        gzfs.CopyTo(outFS)
-
-        gfs.Close()
-        gzfs.Close()
+        Try
+            gzfs.CopyTo(outFS)
+        Catch
+            outFS.Close()
+            Throw
+        Finally
+            gfs.Close()
+            gzfs.Close()
+        End Try
 
         Return outFS
     End Function
@@ -441,10 +450,12 @@ Public Module General
         Dim gzfs As New System.IO.Compression.GZipStream(gfs, System.IO.Compression.CompressionMode.Decompress)
         Dim outMS As New System.IO.MemoryStream()
 
-        gzfs.CopyTo(outMS)
-
-        gfs.Close()
-        gzfs.Close()
+        Try
+            gzfs.CopyTo(outMS)
+        Finally
+            gfs.Close()
+            gzfs.Close()
+        End Try
 
         Return outMS
     End Function
@@ -730,7 +741,7 @@ System.Runtime.InteropServices.GuidAttribute)).Value
         ' Any failure, including Process.Start returning Nothing, is shown in a message box and
         ' not rethrown.
         Try
-            SetForegroundWindow(Diagnostics.Process.Start(psi).Handle)
+            SetForegroundWindow(Diagnostics.Process.Start(psi).MainWindowHandle)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
@@ -836,8 +847,8 @@ System.Runtime.InteropServices.GuidAttribute)).Value
 
             ' Scans backwards, comparing strFind from its last byte. "abcabc" with "bc" gives 5,
             ' the start of the last match. No match gives 0.
-            For intStart = bytTarget.Length - 1 To 1 Step -1
-                If (intStart > bytFind.Length) Then
+            For intStart = bytTarget.Length - 1 To 0 Step -1
+                If (intStart >= bytFind.Length - 1) Then
                     For intCnt = bytFind.Length - 1 To 0 Step -1
                         If (bytTarget(intStart - ((bytFind.Length - 1) - intCnt)) <> bytFind(intCnt)) Then
                             Exit For
