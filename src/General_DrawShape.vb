@@ -35,7 +35,9 @@ Public Module General_DrawShape
             CSng(p1.Y - arrowLength * Math.Sin((angle + arrowAngle) * Math.PI / 180)))
 
         ' 塗りつぶし
-        g.FillPolygon(New SolidBrush(pen.Color), {p1, p2, p3})
+        Using brush As New SolidBrush(pen.Color)
+            g.FillPolygon(brush, {p1, p2, p3})
+        End Using
 
     End Sub
 
