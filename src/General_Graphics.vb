@@ -54,6 +54,7 @@ Public Module General_Graphics
         '引数は画像,表示位置X,Y,表示幅X,Y,開始位置,表示幅X,Y,描画ユニット,ImageAttributes
         g.DrawImage(bmpSrc, New Rectangle(0, 0, bmpSrc.Width, bmpSrc.Height), 0, 0, bmpSrc.Width, bmpSrc.Height, GraphicsUnit.Pixel, ia)
         g.Dispose()
+        ia.Dispose()
 
         Return bmpGray
     End Function
@@ -203,40 +204,40 @@ Public Module General_Graphics
 
         init_R = H + 120
         If init_R >= 360 Then init_R = init_R - 360
-        If 0 <= init_R < 60 Then
-            R = tmp1 + (tmp2 - tmp1) * H / 60
-        ElseIf 60 <= H < 180 Then
+        If 0 <= init_R AndAlso init_R < 60 Then
+            R = tmp1 + (tmp2 - tmp1) * init_R / 60
+        ElseIf 60 <= init_R AndAlso init_R < 180 Then
             R = tmp2
-        ElseIf 180 <= H < 240 Then
-            R = tmp1 + (tmp2 - tmp1) * (240 - H) / 60
-        ElseIf 240 <= H < 360 Then
+        ElseIf 180 <= init_R AndAlso init_R < 240 Then
+            R = tmp1 + (tmp2 - tmp1) * (240 - init_R) / 60
+        ElseIf 240 <= init_R AndAlso init_R < 360 Then
             R = tmp1
         End If
 
         init_G = H
-        If 0 <= init_G < 60 Then
-            G = tmp1 + (tmp2 - tmp1) * H / 60
-        ElseIf 60 <= H < 180 Then
+        If 0 <= init_G AndAlso init_G < 60 Then
+            G = tmp1 + (tmp2 - tmp1) * init_G / 60
+        ElseIf 60 <= init_G AndAlso init_G < 180 Then
             G = tmp2
-        ElseIf 180 <= H < 240 Then
-            G = tmp1 + (tmp2 - tmp1) * (240 - H) / 60
-        ElseIf 240 <= H < 360 Then
+        ElseIf 180 <= init_G AndAlso init_G < 240 Then
+            G = tmp1 + (tmp2 - tmp1) * (240 - init_G) / 60
+        ElseIf 240 <= init_G AndAlso init_G < 360 Then
             G = tmp1
         End If
 
         init_B = H - 120
-        If H < 0 Then H += 360
-        If 0 <= init_B < 60 Then
-            B = tmp1 + (tmp2 - tmp1) * H / 60
-        ElseIf 60 <= H < 180 Then
+        If init_B < 0 Then init_B += 360
+        If 0 <= init_B AndAlso init_B < 60 Then
+            B = tmp1 + (tmp2 - tmp1) * init_B / 60
+        ElseIf 60 <= init_B AndAlso init_B < 180 Then
             B = tmp2
-        ElseIf 180 <= H < 240 Then
-            B = tmp1 + (tmp2 - tmp1) * (240 - H) / 60
-        ElseIf 240 <= H < 360 Then
+        ElseIf 180 <= init_B AndAlso init_B < 240 Then
+            B = tmp1 + (tmp2 - tmp1) * (240 - init_B) / 60
+        ElseIf 240 <= init_B AndAlso init_B < 360 Then
             B = tmp1
         End If
 
-        Return Color.FromArgb(A, R, G, B)
+        Return Color.FromArgb(A, CInt(R * 255), CInt(G * 255), CInt(B * 255))
 
     End Function
 
@@ -293,9 +294,9 @@ Public Module General_Graphics
                                         hMax As Integer, sMax As Single, vMax As Single,
                                         hIndexCnt As Integer, sIndexCnt As Integer, vIndexCnt As Integer) As Color
 
-        ' hIndexCnt must be non-zero. Example: DataCount 10 and hIndexCnt 4 give 2.5, which rounds
-        ' to 2, and the remainder 2 adds one, giving 3.
-        Dim hPerCnt As Integer = DataCount / hIndexCnt
+        ' hIndexCnt must be non-zero. Example: DataCount 10 and hIndexCnt 4 give 2 by integer
+        ' division, and the remainder 2 adds one, giving 3.
+        Dim hPerCnt As Integer = DataCount \ hIndexCnt
         If DataCount Mod hIndexCnt > 0 Then hPerCnt += 1
 
         Dim hMinMax As Integer = hMax - hMin
@@ -421,10 +422,11 @@ Public Module General_Graphics
     Public Function ExtractMultiTiffImageToFile(fileName As String, ExtractDirectoryPath As String) As String()
 
         ' The file is opened for read and write, so a read-only file cannot be opened here.
+        Dim tiffStream As New System.IO.FileStream(fileName,
+                                         IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
         Dim decoder As System.Windows.Media.Imaging.BitmapDecoder =
             System.Windows.Media.Imaging.BitmapDecoder.Create(
-                New System.IO.FileStream(fileName,
-                                         IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite),
+                tiffStream,
                 System.Windows.Media.Imaging.BitmapCreateOptions.PreservePixelFormat,
                 System.Windows.Media.Imaging.BitmapCacheOption.Default)
 
@@ -444,6 +446,7 @@ Public Module General_Graphics
             ExtractBmp.Save(ExtractPathArray(cnt))
             ExtractBmp.Dispose()
         Next
+        tiffStream.Close()
 
         Return ExtractPathArray
 
@@ -455,21 +458,24 @@ Public Module General_Graphics
     Public Function ExtractImagesFromMultipageImage(ByVal fileName As String) As Bitmap()
 
         Dim fs As New System.IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-        Dim decoder As System.Windows.Media.Imaging.BitmapDecoder = System.Windows.Media.Imaging.BitmapDecoder.Create(fs,
-                                    System.Windows.Media.Imaging.BitmapCreateOptions.PreservePixelFormat,
-                                    System.Windows.Media.Imaging.BitmapCacheOption.Default)
-        Dim frameCount As Integer = decoder.Frames.Count
+        Try
+            Dim decoder As System.Windows.Media.Imaging.BitmapDecoder = System.Windows.Media.Imaging.BitmapDecoder.Create(fs,
+                                        System.Windows.Media.Imaging.BitmapCreateOptions.PreservePixelFormat,
+                                        System.Windows.Media.Imaging.BitmapCacheOption.Default)
+            Dim frameCount As Integer = decoder.Frames.Count
 
-        Dim bmps(frameCount - 1) As Bitmap '抽出したBitmapを格納するための配列
-        Dim cnt As Integer
-        For cnt = 0 To frameCount - 1
-            Dim bf As System.Windows.Media.Imaging.BitmapFrame = decoder.Frames.Item(cnt)
-            bmps(cnt) = ConvertBitmapFrameToImage(bf)
-        Next
+            Dim bmps(frameCount - 1) As Bitmap '抽出したBitmapを格納するための配列
+            Dim cnt As Integer
+            For cnt = 0 To frameCount - 1
+                Dim bf As System.Windows.Media.Imaging.BitmapFrame = decoder.Frames.Item(cnt)
+                bmps(cnt) = ConvertBitmapFrameToImage(bf)
+            Next
 
-        ' The stream is closed only after every frame has been converted.
-        fs.Close()
-        Return bmps
+            Return bmps
+        Finally
+            ' The stream is closed after every frame has been converted, or when decoding fails.
+            fs.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -486,7 +492,9 @@ Public Module General_Graphics
         encoder.Save(ms)
 
         '書き込んだBMPをImageに変換
-        Dim bmp As Bitmap = DirectCast(Image.FromStream(ms).Clone(), Bitmap)
+        Dim srcImg As Image = Image.FromStream(ms)
+        Dim bmp As Bitmap = DirectCast(srcImg.Clone(), Bitmap)
+        srcImg.Dispose()
 
         ms.Close()
 
@@ -545,8 +553,11 @@ Public Module General_Graphics
             System.IO.FileShare.None)
         ' FileMode.Create overwrites an existing file, and FileShare.None blocks other opens while
         ' writing.
-        encoder.Save(outStream)
-        outStream.Close()
+        Try
+            encoder.Save(outStream)
+        Finally
+            outStream.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -556,7 +567,10 @@ Public Module General_Graphics
     Public Function CreateBitmap(FilePath As String) As Bitmap
 
         Dim fs As New System.IO.FileStream(FilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim bmp As New Bitmap(fs)
+        Dim ms As New System.IO.MemoryStream()
+        fs.CopyTo(ms)
+        ms.Position = 0
+        Dim bmp As New Bitmap(ms)
         'Bitmapのロックを防ぐには毎回Closeする
         fs.Close()
         Return bmp
