@@ -43,6 +43,11 @@ Public Module General_ZipArchive
                         Directory.CreateDirectory(fx)
                     End If
 
+                    ' A directory entry has an empty name; its folder was created above.
+                    If db.Name.Length = 0 Then
+                        Continue For
+                    End If
+
                     Using ds = db.Open()
                         ' File.Create overwrites any existing file of the same name.
                         Using dss = File.Create(ff)
@@ -56,13 +61,13 @@ Public Module General_ZipArchive
     Public Sub Zip_CreateFromDirectoryByContents(FilePath As String, DirectoryPath As String)
         Using fs As Stream = File.Create(FilePath)
             Using da = New ZipArchive(fs, ZipArchiveMode.Create)
-                Dim rootDir As String = Path.GetFullPath(DirectoryPath) & Path.DirectorySeparatorChar
+                Dim rootDir As String = Path.GetFullPath(DirectoryPath).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
 
                 ' Only files are stored, so empty subdirectories are not kept.
                 For Each fb In Directory.EnumerateFiles(DirectoryPath, "*", SearchOption.AllDirectories)
                     ' Removing the root prefix leaves a path relative to DirectoryPath as the
                     ' entry name.
-                    Dim entryName As String = Path.GetFullPath(fb).Replace(rootDir, String.Empty)
+                    Dim entryName As String = Path.GetFullPath(fb).Replace(rootDir, String.Empty).Replace(Path.DirectorySeparatorChar, "/"c)
                     Dim db = da.CreateEntry(entryName)
 
                     Using ds = File.OpenRead(fb)
