@@ -542,6 +542,7 @@ Public Class KouteihyouLayout
                             End If
                         Case SelectionType.LabelItem
                             ActSelectionSet = MSP.KTH.KouteihyouArea.GetSelectionSet_PointBoxFromLocation(e.Location, DisplaySet, MSP.KTH.HinagataInfo)
+                            If IsNothing(ActSelectionSet) Then Exit Sub
                             If ActSelectionSet.Type = SelectionType.PointBox Then
                                 ReDim ArySelectionSet(0)
                                 ArySelectionSet(0) = ActSelectionSet
@@ -903,15 +904,15 @@ Public Class KouteihyouLayout
                             If selectSet.Type = SelectionType.KouteiItem Then
                                 '既に工程があるところで始まったら工程追加モードは出る
                                 ActiveControlMode = ControlMode.Pointer
-                                If ActSelectionSet.mdStartTime < ActSelectionSet.mmStartTime Then
-                                    startTime = ActSelectionSet.mdStartTime
+                                If selectSet.mdStartTime < selectSet.mmStartTime Then
+                                    startTime = selectSet.mdStartTime
                                 Else
-                                    startTime = ActSelectionSet.mmStartTime
+                                    startTime = selectSet.mmStartTime
                                 End If
-                                If ActSelectionSet.mdEndTime < ActSelectionSet.mmEndTime Then
-                                    endTime = ActSelectionSet.mmEndTime
+                                If selectSet.mdEndTime < selectSet.mmEndTime Then
+                                    endTime = selectSet.mmEndTime
                                 Else
-                                    endTime = ActSelectionSet.mdEndTime
+                                    endTime = selectSet.mdEndTime
                                 End If
                             Else
                                 ' Over an empty cell, the status bar shows that cell's span.
@@ -928,15 +929,15 @@ Public Class KouteihyouLayout
                             Dim endTime As DateTime
                             If selectSet.Type = SelectionType.LabelItem Then
                                 ActiveControlMode = ControlMode.Pointer
-                                If ActSelectionSet.mdStartTime < ActSelectionSet.mmStartTime Then
-                                    startTime = ActSelectionSet.mdStartTime
+                                If selectSet.mdStartTime < selectSet.mmStartTime Then
+                                    startTime = selectSet.mdStartTime
                                 Else
-                                    startTime = ActSelectionSet.mmStartTime
+                                    startTime = selectSet.mmStartTime
                                 End If
-                                If ActSelectionSet.mdEndTime < ActSelectionSet.mmEndTime Then
-                                    endTime = ActSelectionSet.mmEndTime
+                                If selectSet.mdEndTime < selectSet.mmEndTime Then
+                                    endTime = selectSet.mmEndTime
                                 Else
-                                    endTime = ActSelectionSet.mdEndTime
+                                    endTime = selectSet.mdEndTime
                                 End If
                             Else
                                 startTime = selectSet.mmStartTime
@@ -1345,15 +1346,20 @@ Public Class KouteihyouLayout
             For Each LayerItem In LayerSet.GetArrayContentItems()
                 PaintContent(bw, LayerItem, DisplaySet)
             Next
+            If bw.CancellationPending Then e.Cancel = True
 
         Catch ex As Exception
-            ' Any failure while rendering is reported as a cancellation. RunWorkerCompleted then
-            ' starts a new render instead of merging partial layers.
+            ' Any failure while rendering is passed on as the run's error. RunWorkerCompleted then
+            ' neither merges partial layers nor starts a new render.
             System.GC.Collect()
 
-            e.Cancel = True
+            Throw
 
         Finally
+            If TypeOf e.Result Is IDisposable Then
+                DirectCast(e.Result, IDisposable).Dispose()
+                e.Result = Nothing
+            End If
             If Not IsNothing(BlankImage) Then
                 BlankImage.Dispose()
                 BlankImage = Nothing
@@ -1368,9 +1374,10 @@ Public Class KouteihyouLayout
     Private Sub bgwPaint_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
     End Sub
     Private Sub bgwPaint_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        ' A cancelled or failed run starts over. Only a run that finished is merged into the
-        ' screen image.
-        If e.Cancelled Then
+        ' A cancelled run starts over, and a failed run is left as it is. Only a run that
+        ' finished is merged into the screen image.
+        If Not IsNothing(e.Error) Then
+        ElseIf e.Cancelled Then
             RefreshKouteihyou()
         Else
             MargeLayers()
@@ -1399,7 +1406,9 @@ Public Class KouteihyouLayout
             ReDim Preserve ArrayContentItem(ArrayContentItem.Length)
             '凡例を一番上にする
             ArrayContentItem(ArrayContentItem.Length - 1) = LayerSet.Legend
-            LayerSet.MargeImage(gr, ArrayContentItem)
+            SyncLock LayerLock
+                LayerSet.MargeImage(gr, ArrayContentItem)
+            End SyncLock
 
             gr.Dispose()
             gr = Nothing
@@ -1423,13 +1432,16 @@ Public Class KouteihyouLayout
             ' Each layer image is made at ImageSize, the size of the last background render and
             ' not the current view size, so repaints done in the foreground line up with the
             ' layers from the background render.
-            Ly.NewImage(DisplaySet.ImageSize.Width, DisplaySet.ImageSize.Height)
-            Dim gr As Graphics = Ly.GetGraphics
-            Ly.SetTransform(gr, DisplaySet)
-            Ly.Paint(bgw, gr, DisplaySet)
-            Ly.DisposeGraphics(gr)
+            SyncLock LayerLock
+                Ly.NewImage(DisplaySet.ImageSize.Width, DisplaySet.ImageSize.Height)
+                Dim gr As Graphics = Ly.GetGraphics
+                Ly.SetTransform(gr, DisplaySet)
+                Ly.Paint(bgw, gr, DisplaySet)
+                Ly.DisposeGraphics(gr)
+            End SyncLock
         End If
     End Sub
+    Private ReadOnly LayerLock As New Object
     Public Function GetPaintDisplayImageRect() As Rectangle
         ' This gives where the last rendered image belongs after zooming or panning since that
         ' render. With Scale 2, LastImageScale 1, Offset.X 50, LastImageOffset.X 10 and a width of
