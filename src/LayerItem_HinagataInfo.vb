@@ -275,6 +275,10 @@ Public Class LayerItem_HinagataInfo
         SF = Nothing
         F1.Dispose()
         F1 = Nothing
+        F1F.Dispose()
+        F1F = Nothing
+        F2.Dispose()
+        F2 = Nothing
         F3.Dispose()
         F3 = Nothing
         F4.Dispose()
