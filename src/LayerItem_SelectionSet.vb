@@ -41,6 +41,7 @@ Public Class LayerItem_SelectionSet
             ' Width and height are reset for each item, so a DousenPoint gets grips but no frame.
             EW = 0
             EH = 0
+            ER = 0
             DR = SSet.DR
 
             Dim GPS() As PointF
