@@ -6,6 +6,7 @@ Public Class MSP_Base
 
         ' False overwrites an existing file instead of appending to it.
         Dim SW As New System.IO.StreamWriter(FilePath, False, General_TextEncoding.GetEncoding)
+        Try
 
             ' The header starts from Columns(0), so the table needs at least one column.
             Dim STR As String = General.ConvCSVFormat(DT.Columns(0).ColumnName)
@@ -25,7 +26,9 @@ Public Class MSP_Base
                 SW.WriteLine(STR)
             Next
 
+        Finally
             SW.Close()
+        End Try
 
         End Sub
     Public Overridable Sub LoadTable(ByVal FilePath As String, ByVal DT As DataTable)
@@ -36,6 +39,7 @@ Public Class MSP_Base
         If IsNothing(FS) Then Exit Sub
 
         Dim SR As New System.IO.StreamReader(FS, General_TextEncoding.GetEncoding)
+        Try
 
         ' The first record is the header. Later fields are matched to columns by position, so a
         ' record must not have more fields than the header.
@@ -86,8 +90,10 @@ Public Class MSP_Base
 
         End While
 
-        SR.Close()
-        FS.Close()
+        Finally
+            SR.Close()
+            FS.Close()
+        End Try
 
     End Sub
 
