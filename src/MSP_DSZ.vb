@@ -106,6 +106,8 @@ Public Class LayerItem_Dousen
                     PointF(j).Y = Y
                 Next
                 gr.DrawLines(pen_Line, PointF)
+            Else
+                PointF = {}
             End If
             If PointF.Length >= 2 Then
                 ' The last two points are handed to DrawArrowHead, so the final segment sets where
@@ -128,6 +130,8 @@ Public Class LayerItem_Dousen
         pen_Whitebk = Nothing
         sb_Black.Dispose()
         sb_Black = Nothing
+        sb_White.Dispose()
+        sb_White = Nothing
     End Sub
 End Class
 
@@ -290,9 +294,9 @@ Public Class LayerItem_DousenzuLegend
 
                 ItemY += ItemH
             Next
-            ' One row height is added per ingredient matched by the filter, visible or not. For
-            ' example, 3 matches at height 20 add 60.
-            Full_rect.Height += DR.Length * ItemH
+            ' One row height is added per visible ingredient drawn. For
+            ' example, 3 visible ingredients at height 20 add 60.
+            Full_rect.Height = ItemY - Full_rect.Y
             gr.DrawRectangle(penRect, Full_rect.X, Full_rect.Y, Full_rect.Width, Full_rect.Height)
         Next
 
@@ -300,6 +304,8 @@ Public Class LayerItem_DousenzuLegend
         font = Nothing
         penKondate.Dispose()
         penKondate = Nothing
+        penRect.Dispose()
+        penRect = Nothing
     End Sub
 
     '■ 区域凡例を描画
@@ -340,6 +346,11 @@ Public Class LayerItem_DousenzuLegend
             DrawStringInRectangle(gr, Text, font, Color.Black, TextColor, Color.Empty, rect)
             ItemY += ItemH
         Next
+
+        font.Dispose()
+        font = Nothing
+        sb_White.Dispose()
+        sb_White = Nothing
     End Sub
 
     ' 長方形内に文字列を描画する関数
@@ -358,7 +369,7 @@ Public Class LayerItem_DousenzuLegend
         ' at the end.
         Dim newFont As New Font(newFamily, newSize, newStyle)
         ' Each pass shrinks the copy by 0.5 pt and re-measures, e.g. 7 → 6.5 → 6.
-        While (textSize.Width > rect.Width OrElse textSize.Height > rect.Height) AndAlso font.Size > 1
+        While (textSize.Width > rect.Width OrElse textSize.Height > rect.Height) AndAlso newFont.Size > 1
             newFamily = newFont.FontFamily
             newSize = newFont.Size
             newStyle = newFont.Style
@@ -383,6 +394,10 @@ Public Class LayerItem_DousenzuLegend
         newFont = Nothing
         SB.Dispose()
         SB = Nothing
+        P_Border.Dispose()
+        P_Border = Nothing
+        sf.Dispose()
+        sf = Nothing
     End Sub
 
 End Class
