@@ -371,6 +371,7 @@ Public Class MSP_Dousen
         DousenID = DR_Dsn.Item(clmID)
 
         Dim DRs() As DataRow = DT_Point.Select("[" & clmPoint_DousenID & "]='" & DousenID & "'", "[" & clmPoint_Index & "] ASC")
+        If DRs.Length = 0 Then Exit Function
 
         Dim x As Single, y As Single
         Dim MinX As Single = Single.MaxValue, MinY As Single = Single.MaxValue
