@@ -21,12 +21,13 @@ Public Class MSP_KondateMerge
         MSP_SUB.Initialize()
         MSP_SUB.CreateWorkDirectory()
 
-        ' Extraction runs only when the folder is absent; a later open of a file with the same
-        ' base name reads the existing folder.
+        ' Any folder left from an earlier open of a file with the same base name is removed, so
+        ' the chosen file is always extracted afresh.
         Dim dirTMPF As String = Path.Combine(StartUp.MSP.AppTempDirectory, "TMPF\" & fileName)
-        If Not Directory.Exists(dirTMPF) Then
-            Call General_ZipArchive.Zip_ExtractToDirectoryByContents(FilePath, dirTMPF)
+        If Directory.Exists(dirTMPF) Then
+            Directory.Delete(dirTMPF, True)
         End If
+        Call General_ZipArchive.Zip_ExtractToDirectoryByContents(FilePath, dirTMPF)
         Dim targetDirPath As String = Path.Combine(dirTMPF, MSP_SUB.SubDir_DOC)
         Dim targetFilePath As String = Path.Combine(targetDirPath, MSP_SUB.SubDir_DOC & ".xml")
         If File.Exists(targetFilePath) Then
@@ -123,7 +124,7 @@ Public Class MSP_KondateMerge
                     tgtSTRowIndex = RowIndex + (i + 1)
                     TMPA = targetMSP.KTH.HinagataInfo.GetKondateStaffSubIndex_fromStaffRowIndex(tgtSTRowIndex)
                     If IsNothing(TMPA) Then
-                        Stop
+                        Continue For
                     End If
                     If Not IsNothing(TMPA) Then
                         If TMPA.Length = 2 Then
