@@ -81,10 +81,10 @@ Public Class UcBasicInformation
     Private Sub dgvKondateStaff_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvKondateInfo.CellContentClick
     End Sub
     Private Sub dgvKondateStaff_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles dgvKondateInfo.UserDeletingRow
-        If IsNothing(dgvKondateInfo.CurrentRow) Then Exit Sub
+        If IsNothing(e.Row) Then Exit Sub
         Dim IdColumnIndex As Integer = dgvKondateInfo.Columns("KondateID").Index
         ' A row with an empty ID has no linked data, so it is deleted without a prompt.
-        If CStr(dgvKondateInfo.CurrentRow.Cells(IdColumnIndex).Value) = "" Then
+        If CStr(e.Row.Cells(IdColumnIndex).Value) = "" Then
             Exit Sub
         End If
         Dim result As DialogResult = MessageBox.Show("工程表及び動線図で使用している情報を削除しようとしています。" & vbCrLf &
