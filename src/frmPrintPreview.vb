@@ -64,10 +64,11 @@ Public Class frmPrintPreview
         Dim p As Integer
         For Each pSize As Printing.PaperSize In pDocument.PrinterSettings.PaperSizes
             If pSize.Height <> 0 AndAlso pSize.Width <> 0 Then
-                ' Hashtable.Add throws ArgumentException if the printer reports the same paper
-                ' name twice.
-                hsPaperIndex.Add(pSize.PaperName, p)
-                tcmbPaper.Items.Add(pSize.PaperName)
+                ' A paper name the printer reports twice is listed once, mapped to its first entry.
+                If Not hsPaperIndex.ContainsKey(pSize.PaperName) Then
+                    hsPaperIndex.Add(pSize.PaperName, p)
+                    tcmbPaper.Items.Add(pSize.PaperName)
+                End If
             End If
             ' p counts every PaperSizes entry, including skipped zero-size ones, so the stored
             ' value stays a valid index into PaperSizes.
@@ -159,6 +160,10 @@ Public Class frmPrintPreview
                 ' プレビューが差し替えたままの PrintController（Mono）をプリンタ用に戻す
                 dlg.Document.PrintController = New PrintControllerWithStatusDialog(New Printing.StandardPrintController)
                 dlg.Document.Print()
+
+                ' The preview shows the whole document again after printing a range.
+                PrintItem.PageIndex_Start = 0
+                PrintItem.PageIndex_End = PrintItem.PageCount - 1
 
             End If
         End Using
