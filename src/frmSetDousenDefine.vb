@@ -114,16 +114,18 @@ Public Class frmSetDousenDefine
     Private Sub btnInputShokuzai_Click(sender As Object, e As EventArgs) Handles btnInputShokuzai.Click
         Using fisz As New frmInputShokuzai()
             Dim listText As New StringBuilder
+            Dim isFirstRow As Boolean = True
             For Each sRow As DataGridViewRow In dgvShokuzaiDefine.Rows
                 If sRow.IsNewRow = False Then
                     ' The separator goes before every item but the first, so three rows give two
                     ' CR LF pairs and line i matches row i.
-                    If listText.Length <> 0 Then
+                    If Not isFirstRow Then
                         listText.Append(Chr(13) & Chr(10))
                     End If
+                    isFirstRow = False
                     ' A DBNull name still takes up its line, which keeps the line numbers aligned
                     ' with the row indexes.
-                    If Not IsDBNull(sRow.Cells("Shokuzai").Value) Then
+                    If sRow.Cells("Shokuzai").Value IsNot Nothing AndAlso Not IsDBNull(sRow.Cells("Shokuzai").Value) Then
                         listText.Append(sRow.Cells("Shokuzai").Value.ToString)
                     End If
                 End If
