@@ -36,10 +36,24 @@ Public Class frmSetKouteiItem
 
         ' Val reads blank or non-numeric text as 0, so such a field becomes hour or minute 0 on
         ' the service day.
-        ThisTimeMin = New Date(HI.MealServiceDay.Year, HI.MealServiceDay.Month, HI.MealServiceDay.Day,
-                               Val(txtStartHour.Text), Val(txtStartMinute.Text), 0)
-        ThisTimeMax = New Date(HI.MealServiceDay.Year, HI.MealServiceDay.Month, HI.MealServiceDay.Day,
-                               Val(txtEndHour.Text), Val(txtEndMinute.Text), 0)
+        Try
+            ThisTimeMin = New Date(HI.MealServiceDay.Year, HI.MealServiceDay.Month, HI.MealServiceDay.Day,
+                                   Val(txtStartHour.Text), Val(txtStartMinute.Text), 0)
+        Catch ex As Exception When TypeOf ex Is ArgumentOutOfRangeException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("開始時間を作業時間の範囲内にしてください。", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            e.Cancel = True
+
+            Exit Sub
+        End Try
+        Try
+            ThisTimeMax = New Date(HI.MealServiceDay.Year, HI.MealServiceDay.Month, HI.MealServiceDay.Day,
+                                   Val(txtEndHour.Text), Val(txtEndMinute.Text), 0)
+        Catch ex As Exception When TypeOf ex Is ArgumentOutOfRangeException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("終了時間を作業時間の範囲内にしてください。", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            e.Cancel = True
+
+            Exit Sub
+        End Try
 
         If ThisTimeMin < ShinQTimeMin Then
             MessageBox.Show("開始時間を作業時間の範囲内にしてください。", My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
