@@ -8,6 +8,8 @@ Public Class ucDousenzu_Document
 
     Private _CurrentSystemMode As SystemMode
 
+    Private _PaintErrorShown As Boolean
+
     Public Property DSZ_Layout As DousenzuLayout
         Get
             Return _DSZ_Layout
@@ -165,11 +167,16 @@ Public Class ucDousenzu_Document
 
 #End Region
 
+            _PaintErrorShown = False
+
         Catch ex As Exception
-            ' Errors are shown in a message box and not rethrown, so a failing paint does not
-            ' escape the handler.
+            ' Errors are not rethrown, so a failing paint does not escape the handler. The message
+            ' box is shown once, and again only after a paint has completed without error.
             GC.Collect()
-            MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Not _PaintErrorShown Then
+                _PaintErrorShown = True
+                MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
 
         End Try
 
