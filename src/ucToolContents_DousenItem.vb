@@ -121,6 +121,7 @@ Public Class ucToolContents_DousenItem
             ' exit.
             p.Dispose()
             f.Dispose()
+            sf.Dispose()
 
 
             Exit Sub
@@ -164,7 +165,8 @@ Public Class ucToolContents_DousenItem
 
             ' The end cap grows with the line. A width of 2 gives a 6 x 6 cap.
             Dim arrowWidth As Single = LineWidth + 4
-            p.CustomEndCap = New Drawing2D.AdjustableArrowCap(arrowWidth, arrowWidth)
+            Dim arrowCap As New Drawing2D.AdjustableArrowCap(arrowWidth, arrowWidth)
+            p.CustomEndCap = arrowCap
 
             e.Graphics.DrawLine(p, X, Y + H / 5 * 4, X + W, Y + H / 5 * 4)
 
@@ -173,6 +175,8 @@ Public Class ucToolContents_DousenItem
 
             p.Dispose()
             f.Dispose()
+            sf.Dispose()
+            arrowCap.Dispose()
 
 
         End If
