@@ -195,6 +195,7 @@ Public Class ucToolItem
         End If
         ToolItem.MenuItem = New ToolStripMenuItem(str, ToolItem.Image)
         ToolItem.MenuItem.Tag = ToolItem
+        ContextMenuStrip1.Items.Add(ToolItem.MenuItem)
         AddHandler ToolItem.MenuItem.Click, AddressOf MenuItem_Click
 
         ' Level is set before SetParent. The indent only appears once MaxExpandImageWidth is set
@@ -326,6 +327,7 @@ Public Class ucToolItem
         _ToolItems.Clear()
         _ToolItems = Nothing
         _ToolItems = New Collection
+        ContextMenuStrip1.Items.Clear()
 
         ' ExpandHeight restarts from the header height so that later AddToolItem calls sum from
         ' scratch. The collapsed height does not use it, so re-layout is only needed when
@@ -376,6 +378,7 @@ Public Class ucToolItem
                 ' The image is copied so that MakeTransparent does not alter the caller's image.
                 Dim tmp As New Bitmap(_ExpandImage)
                 tmp.MakeTransparent(_TransparentColor)
+                If Not IsNothing(IconExpand.Image) Then IconExpand.Image.Dispose()
                 IconExpand.Image = tmp
                 IconExpand.BackColor = BackColor
             End If
@@ -383,6 +386,7 @@ Public Class ucToolItem
             If Not IsNothing(_ContractImage) Then
                 Dim tmp As New Bitmap(_ContractImage)
                 tmp.MakeTransparent(_TransparentColor)
+                If Not IsNothing(IconExpand.Image) Then IconExpand.Image.Dispose()
                 IconExpand.Image = tmp
                 IconExpand.BackColor = BackColor
             End If
@@ -408,6 +412,7 @@ Public Class ucToolItem
         If Not IsNothing(_Image) Then
             Dim Image As New Bitmap(_Image)
             Image.MakeTransparent(_TransparentColor)
+            If Not IsNothing(Me.Icon.Image) Then Me.Icon.Image.Dispose()
             Me.Icon.Image = Image
         End If
 
@@ -668,7 +673,7 @@ Public Class ucToolItem
     Private Sub ContextMenuStrip1_MouseLeave(sender As Object, e As EventArgs) Handles ContextMenuStrip1.MouseLeave
 
         Dim rect As Rectangle
-        rect.Location = Me.PointToScreen(Me.Location)
+        rect.Location = Me.PointToScreen(New Point(0, 0))
         rect.Size = Me.Size
         ' The menu stays open while the pointer returns over this item.
         If (rect.X <= MousePosition.X) AndAlso (rect.X + rect.Width >= MousePosition.X) AndAlso
