@@ -20,6 +20,7 @@ Partial Public Class ucKouteihyou_Document
 
     Private _KTH_Layout As KouteihyouLayout
     Private _CurrentSystemMode As SystemMode
+    Private _PaintErrorShown As Boolean
 
     ''' <summary>
     ''' New
@@ -128,10 +129,16 @@ Partial Public Class ucKouteihyou_Document
 
             End If
 
+            _PaintErrorShown = False
+
         Catch ex As Exception
-            ' Exceptions are shown in a message box rather than leaving the paint handler.
+            ' Exceptions are not rethrown, so a failing paint does not leave the handler. The
+            ' message box is shown once, and again only after a paint has completed without error.
             GC.Collect()
-            MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Not _PaintErrorShown Then
+                _PaintErrorShown = True
+                MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
 
         End Try
 
