@@ -1674,13 +1674,18 @@ Public Class DousenzuLayout
                 For Each LayerItem As LayerItemBase In .LayerSet.GetArrayContentItems
                     Call PaintContent(bgw, LayerItem, .DisplaySet)
                 Next
+                If bgw.CancellationPending = True Then e.Cancel = True
 
             Catch ex As Exception
-                ' Any failure here is reported as cancelled, so RunWorkerCompleted calls
-                ' RefreshDousenzu again.
+                ' Any failure here is passed on as the run's error, so RunWorkerCompleted neither
+                ' merges partial layers nor calls RefreshDousenzu again.
                 System.GC.Collect()
-                e.Cancel = True
+                Throw
             Finally
+                If TypeOf e.Result Is IDisposable Then
+                    DirectCast(e.Result, IDisposable).Dispose()
+                    e.Result = Nothing
+                End If
 
                 ' The bitmap is disposed here whether or not a clone was handed out as the result.
                 If IsNothing(_IMG) = False Then
@@ -1704,9 +1709,9 @@ Public Class DousenzuLayout
 
     Private Sub bgwPaint_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         With Me
-            ' e.Cancelled is true whenever DoWork set e.Cancel, including after an exception
-            ' there.
-            If e.Cancelled = True Then
+            ' A cancelled run paints again, and a failed run is left as it is.
+            If IsNothing(e.Error) = False Then
+            ElseIf e.Cancelled = True Then
                 Call RefreshDousenzu()
 
             Else
@@ -1757,7 +1762,9 @@ Public Class DousenzuLayout
             ' The legend layer is appended last so it is drawn on top of every content layer.
             ReDim Preserve aryLayerItem(aryLayerItem.Length)
             aryLayerItem(aryLayerItem.Length - 1) = .LayerSet.Legend
-            Call .LayerSet.MargeImage(GR, aryLayerItem)
+            SyncLock LayerLock
+                Call .LayerSet.MargeImage(GR, aryLayerItem)
+            End SyncLock
 
             GR.Dispose()
             GR = Nothing
@@ -1792,16 +1799,19 @@ Public Class DousenzuLayout
 
         ' Each layer image is sized from ImageSize, the snapshot taken by RefreshDousenzu, so all
         ' layers match when they are merged.
-        Ly.NewImage(DisplaySet.ImageSize.Width, DisplaySet.ImageSize.Height)
-        Dim gr As Graphics = Ly.GetGraphics
+        SyncLock LayerLock
+            Ly.NewImage(DisplaySet.ImageSize.Width, DisplaySet.ImageSize.Height)
+            Dim gr As Graphics = Ly.GetGraphics
 
-        Ly.SetTransform(gr, DisplaySet)
+            Ly.SetTransform(gr, DisplaySet)
 
-        Ly.Paint(bgw, gr, DisplaySet)
+            Ly.Paint(bgw, gr, DisplaySet)
 
-        Ly.DisposeGraphics(gr)
+            Ly.DisposeGraphics(gr)
+        End SyncLock
 
     End Sub
+    Private ReadOnly LayerLock As New Object
 
     ''' <summary>
     ''' 描画 - 現在のイメージの表示位置、大きさを計算する関数
