@@ -139,6 +139,15 @@ Public Class KouteihyouTests
         grid.Rows(0).Cells("Kondate").Value = "変更"
         TestHost.CloseDialogsDuring(Sub() TestHost.Click(UC.btnCancel))
         Assert.Equal("カレー", grid.Rows(0).Cells("Kondate").Value)
+
+        ' Delete キーで消す行に ID があれば、現在の行に ID がなくても確かめる（いいえで残る）
+        TestHost.Click(UC.btnInsertRow)
+        grid.CurrentCell = grid.Rows(2).Cells("Kondate")
+        Dim deleting As New DataGridViewRowCancelEventArgs(grid.Rows(0))
+        Dim asked As List(Of String) = TestHost.CloseDialogsDuring(Sub() GetType(DataGridView).GetMethod("OnUserDeletingRow", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {deleting}),
+                                                                   Sub(f) f.DialogResult = DialogResult.No)
+        Assert.Single(asked)
+        Assert.True(deleting.Cancel)
     End Sub
 
     <Fact>
@@ -217,6 +226,12 @@ Public Class KouteihyouTests
         Drag(New Point(CInt(r.Right), CInt(r.Y + r.Height / 2)), At(1, 150))
         Assert.Single(Items())
         Assert.True(CDate(task("EndTime")) >= StartUp.MSP.KTH.HinagataInfo.WorkTime_Start.AddMinutes(150))
+
+        ' 別の工程を加えたあと、工程ツールで前の工程に重ねると、その工程の時刻が出る
+        AddTask(0, 180, 210)
+        TestHost.Click(StartUp.FrmMain.ucToolContents_KouteiItem)
+        Mouse("MouseMove", At(1, 60), MouseButtons.None)
+        Assert.Equal(CDate(task("StartTime")).ToShortTimeString() & " - " & CDate(task("EndTime")).ToShortTimeString(), StartUp.FrmMain.tsStatus_MainLabel.Text)
     End Sub
 
     <Fact>
@@ -254,6 +269,18 @@ Public Class KouteihyouTests
                                     End Sub)
         Assert.Equal("炊飯", task("Caption"))
         Assert.Equal(CDate(task("StartTime")).AddHours(2), task("EndTime"))
+
+        ' 時刻にない 25 時で OK を押すと、知らせて閉じない
+        Using f As New frmSetKouteiItem
+            f.txtKouteiCaption.Text = "炊飯"
+            f.txtStartHour.Text = CStr(CDate(task("StartTime")).Hour)
+            f.txtEndHour.Text = "25"
+            f.DialogResult = DialogResult.OK
+            Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+            Dim shown As List(Of String) = TestHost.CloseDialogsDuring(Sub() GetType(Form).GetMethod("OnFormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {closing}))
+            Assert.True(closing.Cancel)
+            Assert.Single(shown)
+        End Using
     End Sub
 
     <Fact>

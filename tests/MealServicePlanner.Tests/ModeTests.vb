@@ -46,6 +46,12 @@ Public Class ModeTests
         Dim before As Point = layout.DisplaySet.Offset
         pressKey(Keys.Down)
         Assert.NotEqual(before, layout.DisplaySet.Offset)
+
+        ' ボードが作り直されても、ボードで押したキーは一度だけ働く
+        Dim stepY As Integer = layout.DisplaySet.Offset.Y - before.Y
+        before = layout.DisplaySet.Offset
+        GetType(Control).GetMethod("OnPreviewKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(StartUp.FrmMain.ucTool_SetDousen, {New PreviewKeyDownEventArgs(Keys.Down)})
+        Assert.Equal(before.Y + stepY, layout.DisplaySet.Offset.Y)
     End Sub
 
     <Fact>
