@@ -41,54 +41,54 @@ Public Class MSP_Base
         Dim SR As New System.IO.StreamReader(FS, General_TextEncoding.GetEncoding)
         Try
 
-        ' The first record is the header. Later fields are matched to columns by position, so a
-        ' record must not have more fields than the header.
-        Dim Columns() As String = General.SplitCSV(SR)
+            ' The first record is the header. Later fields are matched to columns by position, so a
+            ' record must not have more fields than the header.
+            Dim Columns() As String = General.SplitCSV(SR)
 
-        While SR.Peek <> -1
+            While SR.Peek <> -1
 
-            Dim CSVdata() As String = General.SplitCSV(SR)
+                Dim CSVdata() As String = General.SplitCSV(SR)
 
-            Dim DR As DataRow = DT.NewRow
+                Dim DR As DataRow = DT.NewRow
 
-            For index As Integer = 0 To CSVdata.Length - 1
+                For index As Integer = 0 To CSVdata.Length - 1
 
-                '読み込みデータの各カラムの名前に一致する列が既存のテーブル（DT)に存在するか
-                If DT.Columns.Contains(Columns(index)) Then
-                    Select Case DT.Columns.Item(Columns(index)).DataType.Name
-                        ' Val turns empty or non-numeric text into 0 instead of failing, e.g.
-                        ' "12abc" gives 12.
-                        Case "Int32", "Int16", "Double", "Single"
-                            DR(Columns(index)) = Val(CSVdata(index))
-                        Case "Boolean"
-                            If CSVdata(index) = "" Then
-                                DR(Columns(index)) = False
-                            Else
+                    '読み込みデータの各カラムの名前に一致する列が既存のテーブル（DT)に存在するか
+                    If DT.Columns.Contains(Columns(index)) Then
+                        Select Case DT.Columns.Item(Columns(index)).DataType.Name
+                            ' Val turns empty or non-numeric text into 0 instead of failing, e.g.
+                            ' "12abc" gives 12.
+                            Case "Int32", "Int16", "Double", "Single"
+                                DR(Columns(index)) = Val(CSVdata(index))
+                            Case "Boolean"
+                                If CSVdata(index) = "" Then
+                                    DR(Columns(index)) = False
+                                Else
+                                    DR(Columns(index)) = CSVdata(index)
+                                End If
+                            Case Else
                                 DR(Columns(index)) = CSVdata(index)
-                            End If
-                        Case Else
-                            DR(Columns(index)) = CSVdata(index)
-                    End Select
-                Else
-                    ' A column the table lacks is added as String so the file's data is kept.
-                    ' Later rows then find it through Contains.
-                    Dim DC As New DataColumn(Columns(index), GetType(String))
-                    DT.Columns.Add(DC)
+                        End Select
+                    Else
+                        ' A column the table lacks is added as String so the file's data is kept.
+                        ' Later rows then find it through Contains.
+                        Dim DC As New DataColumn(Columns(index), GetType(String))
+                        DT.Columns.Add(DC)
 
-                    DR(Columns(index)) = CSVdata(index)
-                End If
+                        DR(Columns(index)) = CSVdata(index)
+                    End If
 
-            Next
+                Next
 
-            ' A row that breaks a constraint, such as a duplicate primary key, is reported and
-            ' skipped, and loading goes on.
-            Try
-                DT.Rows.Add(DR)
-            Catch ex As Exception
-                MessageBox.Show(FrmMain, ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End Try
+                ' A row that breaks a constraint, such as a duplicate primary key, is reported and
+                ' skipped, and loading goes on.
+                Try
+                    DT.Rows.Add(DR)
+                Catch ex As Exception
+                    MessageBox.Show(FrmMain, ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End Try
 
-        End While
+            End While
 
         Finally
             SR.Close()
