@@ -390,8 +390,8 @@ Public Class KouteihyouLayout
         Dim StaffRowIndex As Integer = KA.GetStaffRowIndex(Location, Me.DisplaySet)
         ' Each staff row is 120 units tall and starts at Kouteihyou_Y. With Kouteihyou_Y 100, row
         ' 2 starts at 340.
-        Dim StaffAreaY As Single = KA.Kouteihyou_Y + 120.0F * StaffRowIndex
-        Dim StaffAreaH As Single = 120.0F
+        Dim StaffAreaY As Single = KA.Kouteihyou_Y + MSP_KouteihyouArea.DefaultRowHeight * StaffRowIndex
+        Dim StaffAreaH As Single = MSP_KouteihyouArea.DefaultRowHeight
         Dim CoordinatesTime As DateTime = MSP.KTH.KouteihyouArea.GetTime(MovedPoint, HI, False)
         Dim CoordinatesRateY As Single = MSP.KTH.KouteihyouArea.GetCoordinatesRateY(MovedPoint.Y, StaffAreaY, StaffAreaH)
         Dim DR As DataRow = selectionSet.DR
@@ -1238,7 +1238,7 @@ Public Class KouteihyouLayout
         Dim newCoordinatesTime As DateTime = orgCoordinatesTime
         Dim newCoordinatesRateY As Single = orgCoordinatesRateY
         Dim StaffAreaY As Single
-        Dim StaffAreaH As Single = 120.0F
+        Dim StaffAreaH As Single = MSP_KouteihyouArea.DefaultRowHeight
         ' A label is stored as a staff row, a time and a fraction of the row height. Top and left
         ' grips move that anchor to the mouse and grow the size by the distance the anchor moved,
         ' so the bottom and right edges stay where they were. With the label top at Y 300 and the
@@ -1246,7 +1246,7 @@ Public Class KouteihyouLayout
         Select Case ControlMode
             Case ControlMode.SelectionGripTopLeft, ControlMode.SelectionGripTopMid, ControlMode.SelectionGripTopRight
                 newStaffRowIndex = KouteihyouArea.GetStaffRowIndex(Location, Me.DisplaySet)
-                StaffAreaY = KouteihyouArea.Kouteihyou_Y + 120.0F * newStaffRowIndex
+                StaffAreaY = KouteihyouArea.Kouteihyou_Y + MSP_KouteihyouArea.DefaultRowHeight * newStaffRowIndex
                 newCoordinatesRateY = KouteihyouArea.GetCoordinatesRateY(orgAbsCoordinates.Y, StaffAreaY, StaffAreaH)
                 newLabelHeight += newAbsCoordinates.Y - orgAbsCoordinates.Y
             Case ControlMode.SelectionGripBottomLeft, ControlMode.SelectionGripBottomMid, ControlMode.SelectionGripBottomRight
