@@ -27,18 +27,18 @@ Public Module General_TextEncoding
         Const UNIC = 51932
 
         Dim BytCodeLen As Integer = byts.Length
-        Dim Nooos_Cnt As Integer = 0
+        Dim Binary_Cnt As Integer = 0
         Dim U16LE_Cnt As Integer = 0
-        Dim U16BE_Cnt As Integer = 0
+        Dim Utf8_Cnt As Integer = 0
         Dim Eucjp_Cnt As Integer = 0
-        Dim Ascii_Cnt As Integer = 0
+        Dim Sjis_Cnt As Integer = 0
         Dim i As Integer
 
         For i = 0 To BytCodeLen - 1
             ' Bytes 0 to 6, 127 or 255 mark the data as not plain text, before any multi-byte test
             ' runs.
             If byts(i) <= 6 OrElse byts(i) = 127 OrElse byts(i) = 255 Then
-                Nooos_Cnt += 1
+                Binary_Cnt += 1
                 ' A zero that follows a byte up to 127, and is at neither end, is taken as the
                 ' high byte of a UTF-16LE character.
                 If (BytCodeLen - 1) > i AndAlso byts(i) = 0 AndAlso i > 0 AndAlso byts(i - 1) <= 127 Then
@@ -47,7 +47,7 @@ Public Module General_TextEncoding
             End If
         Next i
 
-        If Nooos_Cnt > 0 Then
+        If Binary_Cnt > 0 Then
             '非文字檔 
             If U16LE_Cnt > 0 Then
                 Return System.Text.Encoding.Unicode
@@ -103,7 +103,7 @@ Public Module General_TextEncoding
             End If
         Next i
 
-        ' Ascii_Cnt counts bytes in valid Shift_JIS pairs; raising i together with Next skips the
+        ' Sjis_Cnt counts bytes in valid Shift_JIS pairs; raising i together with Next skips the
         ' trail byte.
         For i = 0 To BytCodeLen - 2
             byts1 = byts(i)
@@ -114,7 +114,7 @@ Public Module General_TextEncoding
                 If (byts2 >= &H40 AndAlso byts2 <= &H7E) OrElse
                    (byts2 >= &H80 AndAlso byts2 <= &HFC) Then
                     '2バイト目も適合するか
-                    Ascii_Cnt += 2
+                    Sjis_Cnt += 2
                     i += 1
                 End If
             End If
@@ -137,36 +137,36 @@ Public Module General_TextEncoding
 
         Next i
 
-        ' U16BE_Cnt counts bytes in two- and three-byte UTF-8 sequences. Example: E3 81 82 adds 3
-        ' here but only 2 to Ascii_Cnt, so UTF-8 wins.
+        ' Utf8_Cnt counts bytes in two- and three-byte UTF-8 sequences. Example: E3 81 82 adds 3
+        ' here but only 2 to Sjis_Cnt, so UTF-8 wins.
         For i = 0 To BytCodeLen - 2
             byts1 = byts(i)
             byts2 = byts(i + 1)
 
             If (byts1 >= &HC0 AndAlso byts1 <= &HDF) AndAlso (byts2 >= &H80 AndAlso byts2 <= &HBF) Then
-                U16BE_Cnt += 2
+                Utf8_Cnt += 2
                 i += 1
 
             ElseIf (BytCodeLen - 2) > i AndAlso (byts1 >= &HE0 AndAlso byts1 <= &HEF) AndAlso
                    (byts2 >= &H80 AndAlso byts2 <= &HBF) AndAlso
                    (byts(i + 2) >= &H80 AndAlso byts(i + 2) <= &HBF) Then
 
-                U16BE_Cnt += 3
+                Utf8_Cnt += 3
                 i += 2
             End If
         Next i
 
         ' The winning count must be strictly greater than both others; a tie, or all counts zero,
         ' returns Nothing.
-        If Eucjp_Cnt > Ascii_Cnt AndAlso Eucjp_Cnt > U16BE_Cnt Then
+        If Eucjp_Cnt > Sjis_Cnt AndAlso Eucjp_Cnt > Utf8_Cnt Then
             'EUC-JP 
             Return System.Text.Encoding.GetEncoding(UNIC)
 
-        ElseIf Ascii_Cnt > Eucjp_Cnt AndAlso Ascii_Cnt > U16BE_Cnt Then
+        ElseIf Sjis_Cnt > Eucjp_Cnt AndAlso Sjis_Cnt > Utf8_Cnt Then
             '' SHIFT_JIS 
             Return System.Text.Encoding.GetEncoding(AENC)
 
-        ElseIf U16BE_Cnt > Eucjp_Cnt AndAlso U16BE_Cnt > Ascii_Cnt Then
+        ElseIf Utf8_Cnt > Eucjp_Cnt AndAlso Utf8_Cnt > Sjis_Cnt Then
             'UTF-8 
             Return System.Text.Encoding.UTF8
 
