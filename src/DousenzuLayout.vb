@@ -1666,7 +1666,6 @@ Public Class DousenzuLayout
                     e.Cancel = True
                 Else
                     e.Cancel = False
-                    e.Result = _IMG.Clone
                 End If
 
                 ' The layers are painted into their own images on the worker thread. PaintContent
@@ -1682,12 +1681,8 @@ Public Class DousenzuLayout
                 System.GC.Collect()
                 Throw
             Finally
-                If TypeOf e.Result Is IDisposable Then
-                    DirectCast(e.Result, IDisposable).Dispose()
-                    e.Result = Nothing
-                End If
 
-                ' The bitmap is disposed here whether or not a clone was handed out as the result.
+                ' The bitmap is disposed here.
                 If IsNothing(_IMG) = False Then
                     _IMG.Dispose()
                     _IMG = Nothing
@@ -1709,8 +1704,9 @@ Public Class DousenzuLayout
 
     Private Sub bgwPaint_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         With Me
-            ' A cancelled run paints again, and a failed run is left as it is.
+            ' A cancelled run paints again.
             If IsNothing(e.Error) = False Then
+                ' A failed run is left as it is, so a fault that repeats does not paint forever.
             ElseIf e.Cancelled = True Then
                 Call RefreshDousenzu()
 

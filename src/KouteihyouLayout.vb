@@ -1338,7 +1338,6 @@ Public Class KouteihyouLayout
                 e.Cancel = True
             Else
                 e.Cancel = False
-                e.Result = BlankImage.Clone
             End If
 
             ' PaintContent checks CancellationPending before each layer, so a cancel stops the run
@@ -1356,10 +1355,6 @@ Public Class KouteihyouLayout
             Throw
 
         Finally
-            If TypeOf e.Result Is IDisposable Then
-                DirectCast(e.Result, IDisposable).Dispose()
-                e.Result = Nothing
-            End If
             If Not IsNothing(BlankImage) Then
                 BlankImage.Dispose()
                 BlankImage = Nothing
@@ -1374,9 +1369,9 @@ Public Class KouteihyouLayout
     Private Sub bgwPaint_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
     End Sub
     Private Sub bgwPaint_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        ' A cancelled run starts over, and a failed run is left as it is. Only a run that
-        ' finished is merged into the screen image.
+        ' A cancelled run starts over. Only a run that finished is merged into the screen image.
         If Not IsNothing(e.Error) Then
+            ' A failed run is left as it is, so a fault that repeats does not render forever.
         ElseIf e.Cancelled Then
             RefreshKouteihyou()
         Else
