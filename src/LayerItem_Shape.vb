@@ -91,10 +91,10 @@ Public Class LayerItem_Shape
                         gr.DrawEllipse(myPen, Shape_X, Shape_Y, Shape_Width, Shape_Height)
 
                     Case MSP_Shape.ShapeType.HalfEllipseRectangle
-                        '円
+                        '半楕円の長方形（楕円で描く）
                         gr.FillEllipse(myBrush, Shape_X, Shape_Y, Shape_Width, Shape_Height)
-                        ' Circle is drawn as an ellipse, so it is round only when the stored width
-                        ' equals the height.
+                        ' This shape is drawn as an ellipse, so it is round only when the stored
+                        ' width equals the height.
                         gr.DrawEllipse(myPen, Shape_X, Shape_Y, Shape_Width, Shape_Height)
 
                     Case MSP_Shape.ShapeType.RoundedRectangle

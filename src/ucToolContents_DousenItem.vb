@@ -117,8 +117,8 @@ Public Class ucToolContents_DousenItem
             myRectF = New RectangleF(X, Y, W, H)
             e.Graphics.DrawString(Kondate, f, Brushes.Black, myRectF, sf)
 
-            ' The pen and font are made on every paint, so they are released here before the early
-            ' exit.
+            ' The pen, font and string format are made on every paint, so they are released here
+            ' before the early exit.
             p.Dispose()
             f.Dispose()
             sf.Dispose()
