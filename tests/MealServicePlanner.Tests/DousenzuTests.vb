@@ -85,10 +85,6 @@ Public Class DousenzuTests
         StartUp.FrmMain.ItemClick_DousenItem(New ucToolContents_DousenItem With {.DousenDefineID = id}, EventArgs.Empty)
     End Sub
 
-    Private Function Answering(action As Action, answer As Action(Of Form)) As List(Of String)
-        Return TestHost.CloseDialogsDuring(action, answer)
-    End Function
-
     Private Sub ClickItem(item As ToolStripItem)
         GetType(ToolStripItem).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
         Settle()
@@ -162,8 +158,8 @@ Public Class DousenzuTests
         NewDocumentWithFloor()
         L.ActiveControlMode = DousenzuLayout.ControlMode.SetScaleX
         ' 一回目のクリックでは長さを尋ねない
-        Assert.Empty(Answering(Sub() Click(100, 500), Sub(f) f.Close()))
-        Dim asked = Answering(Sub() Click(500, 500),
+        Assert.Empty(TestHost.CloseDialogsDuring(Sub() Click(100, 500), Sub(f) f.Close()))
+        Dim asked = TestHost.CloseDialogsDuring(Sub() Click(500, 500),
                               Sub(f)
                                   f.Controls.OfType(Of TextBox).First.Text = "8000"
                                   f.AcceptButton.PerformClick()
@@ -176,7 +172,7 @@ Public Class DousenzuTests
     <Fact>
     Public Sub LineStylesAreEdited()
         NewDocumentWithFloor()
-        Dim seen = Answering(Sub() GetType(FrmMain).GetMethod("SetDousenDefine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(StartUp.FrmMain, Nothing),
+        Dim seen = TestHost.CloseDialogsDuring(Sub() GetType(FrmMain).GetMethod("SetDousenDefine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(StartUp.FrmMain, Nothing),
                              Sub(f)
                                  Dim frm = CType(f, frmSetDousenDefine)
                                  frm.dgvShokuzaiDefine.Rows(0).Cells("Shokuzai_LineStyle").Value = "破線"
@@ -205,7 +201,7 @@ Public Class DousenzuTests
         Assert.Equal(New RectangleF(100, 100, 200, 80), New RectangleF(CSng(shapes(0)("Shape_X")), CSng(shapes(0)("Shape_Y")), CSng(shapes(0)("Shape_Width")), CSng(shapes(0)("Shape_Height"))))
 
         L.ActiveControlMode = DousenzuLayout.ControlMode.Pointer
-        Dim seen = Answering(Sub() Mouse("double", 200, 140),
+        Dim seen = TestHost.CloseDialogsDuring(Sub() Mouse("double", 200, 140),
                              Sub(f)
                                  Dim dlg = CType(f, frmSetShape)
                                  dlg.txtShapeCaption.Text = "流し"
