@@ -5,7 +5,7 @@ Public Module CheckLine
     ''' and B widened by Range on every side, with open bounds; otherwise it returns -1. Range only
     ''' widens the box and does not cap the distance.
     ''' </summary>
-    Public Function CheckOnLine(AX As Single, AY As Integer, BX As Single, BY As Single, CX As Single, CY As Single, Range As Single) As Single
+    Public Function CheckOnLine(AX As Single, AY As Single, BX As Single, BY As Single, CX As Single, CY As Single, Range As Single) As Single
         'Aからのびる半直線の範囲内にCYがあるか
         '半直線の範囲内にある場合、直線AB上とみます
 

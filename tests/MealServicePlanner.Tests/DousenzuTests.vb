@@ -132,6 +132,8 @@ Public Class DousenzuTests
 
         Assert.Equal({New PointF(100, 300), New PointF(200, 302), New PointF(300, 300), New PointF(300, 500)}, Points(id))
         Assert.True(StartUp.MSP.DSZ.Dousen.DT_Point.Rows.Cast(Of DataRow).All(Function(r) r("DousenID").ToString = id))
+        ' 始点のYが端数でも丸めずに測る：水平線上の点との距離は0
+        Assert.Equal(0F, CheckLine.CheckOnLine(0, 10.5F, 100, 10.5F, 50, 10.5F, 8))
 
         ' 追加した点を引っぱると、保存して開き直しても、線はその点を通って描かれる（点の順に描く）
         Drag(200, 302, 200, 400)
