@@ -1002,7 +1002,8 @@ Public Class MealServicePlanner
                 Call SaveDataTable(FilePath, DT)
             Next
         Catch ex As Exception
-
+            ' A table that cannot be written stops the save and is passed on to the caller.
+            Throw
         End Try
 
     End Sub
@@ -1167,6 +1168,9 @@ Public Class MealServicePlanner
                 End If
 
                 Dim DirPath As String = Path.Combine(dirPath_SrcApp, "SET")
+                ' The settings go to the per-user copy that INI and CNF are read from, the folder
+                ' above WorkDirectory (its SET folder).
+                Dim dirPath_TgtApp As String = Path.Combine(WorkDirectory, "..")
 
                 If Directory.Exists(DirPath) = True Then
                     Dim SubDirPathAry() As String = Directory.GetDirectories(DirPath)
@@ -1180,10 +1184,9 @@ Public Class MealServicePlanner
                                 For Each SubSubDirPath In Directory.GetDirectories(SubDirPath)
                                     ' This strips the old application folder and its separator,
                                     ' e.g. "...\old\SET\AIF\X" becomes "SET\AIF\X", and rebuilds
-                                    ' the path under this application's folder, not the per-user
-                                    ' folder.
+                                    ' the path under the per-user folder.
                                     Dim SubDirName = SubSubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                    DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                    DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                     If InheritSettings_Copy(SubSubDirPath, DirPath_SRC, "ant", AryExclusionName) = True Then
                                         IsSuccessed = True
                                     End If
@@ -1191,14 +1194,14 @@ Public Class MealServicePlanner
                             Case "BRD"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "brd", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
                             Case "FRQ"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "frq", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
@@ -1207,7 +1210,7 @@ Public Class MealServicePlanner
                                 ' are never carried over.
                                 AryExclusionName = {"LNG.ini".ToUpper, "SEC.ini".ToUpper}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "ini", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
@@ -1217,7 +1220,7 @@ Public Class MealServicePlanner
                                 Dim SubDirName As String
                                 For Each subsubdirpath In SubDirectorySubPath
                                     SubDirName = subsubdirpath.Substring(dirPath_SrcApp.Length + 1)
-                                    DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                    DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                     If InheritSettings_Copy(subsubdirpath, DirPath_SRC, "LEG", AryExclusionName) = True Then
                                         IsSuccessed = True
                                     End If
@@ -1225,35 +1228,35 @@ Public Class MealServicePlanner
                             Case "MBD"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "mbd", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
                             Case "MDL"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "mdl", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
                             Case "MCAD"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "mcad", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
                             Case "MCPD"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "mcpd", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If
                             Case "MTR"
                                 AryExclusionName = {}
                                 Dim SubDirName = SubDirPath.Substring(dirPath_SrcApp.Length + 1)
-                                DirPath_SRC = Path.Combine(My.Application.Info.DirectoryPath, SubDirName)
+                                DirPath_SRC = Path.Combine(dirPath_TgtApp, SubDirName)
                                 If InheritSettings_Copy(SubDirPath, DirPath_SRC, "mtr", AryExclusionName) = True Then
                                     IsSuccessed = True
                                 End If

@@ -110,5 +110,9 @@ Public Class BuildAndStartTests
         Assert.Equal({"カレー", "サラダ"}, rows.Select(Function(r) r("Kondate").ToString))
         Assert.Equal("人参/玉葱", rows(0)("Shokuzai").ToString)
         Assert.Equal(3, StartUp.MSP.DSZ.DousenDefine_Shokuzai.DT_DsnShokuzai.Rows.Count)
+
+        ' 表を書けないフォルダへの保存は、成功とせず呼び出し側へ伝える
+        Dim tables As New Hashtable From {{"T", New DataTable("T")}}
+        Assert.ThrowsAny(Of IOException)(Sub() StartUp.MSP.SaveDataSet(IO.Path.Combine(path, "none"), tables))
     End Sub
 End Class
